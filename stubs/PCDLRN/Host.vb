@@ -1,11 +1,23 @@
 ' Stand-in for the measuring host program itself: `mono PCDLRN.exe <program-file>` runs as a
 ' process named PCDLRN, opens the part program file (ProgramFile.vb format) and waits until it is
 ' ended. While it runs, GetObject (HostObject.vb) attaches callers to their host Application.
-Module Host
-    Function Main(args As String()) As Integer
+' Mono names a process after the runtime binary it runs on (and a parent keeps the name it started),
+' so on Linux the host runs on a copy of the runtime named PCDLRN beside PCDLRN.exe: Main goes on
+' through it (same process id), and Start launches it that way as a child process.
+Imports System.Runtime.InteropServices
+
+Public NotInheritable Class Host
+    <DllImport("libc", SetLastError:=True)>
+    Private Shared Function execv(path As String, argv As String()) As Integer
+    End Function
+
+    Public Shared Function Main(args As String()) As Integer
         If args.Length = 0 Then
             Console.Error.WriteLine("usage: PCDLRN <program-file>")
             Return 2
+        End If
+        If IO.File.Exists("/proc/self/cmdline") AndAlso IO.Path.GetFileName(IO.File.ReadAllText("/proc/self/cmdline").Split(ChrW(0))(0)) <> "PCDLRN" Then
+            execv(RuntimeCopy(), {RuntimeCopy(), ExePath(), args(0), Nothing})
         End If
         Dim app As New Application
         Dim part As PartProgram = app.PartPrograms.Open(args(0))
@@ -13,4 +25,42 @@ Module Host
         Threading.Thread.Sleep(Threading.Timeout.Infinite)
         Return 0
     End Function
-End Module
+
+    ''' <summary>
+    ''' Starts the host stand-in on a program file as a child process named PCDLRN and returns it
+    ''' once the host has opened the file; throws when the host ends instead.
+    ''' </summary>
+    Public Shared Function Start(programFile As String) As Process
+        Dim info As ProcessStartInfo
+        If IO.File.Exists("/proc/self/exe") Then
+            info = New ProcessStartInfo(RuntimeCopy(), """" & ExePath() & """ """ & programFile & """")
+        Else
+            info = New ProcessStartInfo(ExePath(), """" & programFile & """")
+        End If
+        info.UseShellExecute = False
+        info.RedirectStandardOutput = True
+        Dim hostProcess As Process = Process.Start(info)
+        If hostProcess.StandardOutput.ReadLine() Is Nothing Then
+            hostProcess.WaitForExit()
+            Throw New InvalidOperationException("The host stand-in ended with exit code " & hostProcess.ExitCode & " on " & programFile)
+        End If
+        Return hostProcess
+    End Function
+
+    Private Shared Function ExePath() As String
+        Return Reflection.Assembly.GetExecutingAssembly().Location
+    End Function
+
+    ''' <summary>The runtime this process runs on, copied once beside PCDLRN.exe under the name PCDLRN.</summary>
+    Private Shared Function RuntimeCopy() As String
+        Dim copy As String = IO.Path.Combine(IO.Path.GetDirectoryName(ExePath()), "PCDLRN")
+        If Not IO.File.Exists(copy) Then
+            Try
+                IO.File.Copy("/proc/self/exe", copy)
+            Catch ex As IO.IOException
+                ' Another process made the copy at the same time.
+            End Try
+        End If
+        Return copy
+    End Function
+End Class
