@@ -25,7 +25,7 @@ Public Class Commands
     Public Function Item(index As Object) As Command
         Dim found As CommandData
         If TypeOf index Is String Then
-            found = List.FirstOrDefault(Function(c) c.ID = index OrElse c.DisplayID = index)
+            found = If(index = "", Nothing, List.FirstOrDefault(Function(c) c.ID = index OrElse If(c.DisplayID, c.ID) = index))
         Else
             Dim i As Integer = CInt(index)
             found = If(i >= 1 AndAlso i <= List.Count, List(i - 1), Nothing)
@@ -180,7 +180,8 @@ Public Class Command
     End Function
 
     Public Function DoubleValue(type As ENUM_FIELD_TYPES, Optional index As Integer = 0) As Double
-        Return ProgramFile.ToDouble(GetText(type, index))
+        Dim text As String = GetText(type, index)
+        Return If(text = "", 0.0, ProgramFile.ToDouble(text))
     End Function
 
     Public Function GetText(type As ENUM_FIELD_TYPES, Optional index As Integer = 0) As String
@@ -262,8 +263,7 @@ Public Class DimensionCmd
     End Sub
 
     Private Function Number(type As ENUM_FIELD_TYPES) As Double
-        Dim text As String = _cmd.GetText(type, 0)
-        Return If(text = "", 0.0, ProgramFile.ToDouble(text))
+        Return _cmd.DoubleValue(type, 0)
     End Function
 
     Public ReadOnly Property IsLocationAxis As Boolean

@@ -6,11 +6,17 @@
 '       <Field Type="UNIT_TYPE" Toggle="2" /> <Field Type="REF_ID" Index="1" Value="CIR1" /> </Command>
 '     <Command Type="1002" ID="LOC1" IsDimension="true" IsLocationAxis="true">
 '       <Field Type="AXIS" Value="X" /> <Field Type="NOMINAL" Value="10" /> ... </Command>
-'     <Command Type="MOVE" ID="CMT1"><Comment Type="PCD_COMMENT_REPORT"><Line>text</Line></Comment></Command>
+'     <Command Type="MOVE" ID="CIR1"> <Point Type="FPOINT_TARGETPLANE" DataSet="FDATA_DATASET_CALC" X="1" Y="2" Z="3" />
+'       <Vector Type="FVECTOR_TARGETPLANE" DataSet="FDATA_DATASET_ACTUAL" X="0" Y="0" Z="1" /> </Command>
+'     <Command Type="MOVE" ID="C1"><Comment Type="PCD_COMMENT_REPORT"><Line>text</Line></Comment></Command>
+'     <Command Type="MOVE" ID="T1"><TraceField Name="Operator" Value="Smith" /></Command>
 '     <Probe Name="PROBE1"><Tip ID="T1A0B0" Diam="2" MeasDiam="1.996" PrbRdv="0.002" X="0" Y="0" Z="-50" /></Probe>
 '   </PartProgram>
 ' Enum values (Type, DataSet, comment type) are given by name or number; numbers use "." as the
-' decimal separator.
+' decimal separator, flags are "true"/"false". A Field is keyed by Type, Index (default 0) and Ex
+' (the selector of the ...Ex reads, e.g. "SEG=1"); a Vector's X, Y, Z hold I, J, K. The data of a
+' dimension command (DimensionCmd) are its fields at index 0 (NOMINAL, F_PLUS_TOL, F_MINUS_TOL,
+' DIM_MEASURED, ..., AXIS, DIM_RPT_DATUM 1-3, UNIT_TYPE and OUTPUT_TYPE toggles, REF_ID n).
 Imports System.Xml.Serialization
 
 <XmlRoot("PartProgram")>
