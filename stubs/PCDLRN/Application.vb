@@ -69,6 +69,13 @@ Public Class Application
         End Get
     End Property
 
+    ''' <summary>The host's program folder: where PCDLRN.exe lies.</summary>
+    Public ReadOnly Property Path As String
+        Get
+            Return IO.Path.GetDirectoryName(GetType(Application).Assembly.Location)
+        End Get
+    End Property
+
     ''' <summary>The licence side of the stand-in: it holds no licence, so it reports none.</summary>
     Public ReadOnly Property LicenseID As String
         Get
