@@ -220,18 +220,6 @@ Partial Public Class PCDMIS
 
 #Region "FIT"
     ''' <summary>
-    ''' TK holds the letters of a fit code and Index its digits, e.g. "H7" gives "H" and 7, "js6"
-    ''' gives "js" and 6.
-    ''' </summary>
-    Private Structure FitParameter_
-        Public TK As String
-        Public Index As Integer
-
-        Public LTol As Integer
-        Public UTol As Integer
-
-    End Structure
-    ''' <summary>
     ''' Looks up the deviations for a fit code and nominal size in the tables under "Files" next to
     ''' the executable. A missing file or no matching row gives 0 for both tolerances.
     ''' </summary>

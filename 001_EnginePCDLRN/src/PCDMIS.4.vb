@@ -293,7 +293,7 @@ Partial Public Class PCDMIS
         If routine Is Nothing Then Throw New ArgumentNullException("routine")
         If commands Is Nothing Then Throw New ArgumentNullException("commands")
 
-        Dim accesscache As PcdComObjects = mdlVariablen.PCD
+        Dim accesscache As PCD_ = mdlVariablen.PCD
 
         Try
             mdlVariablen.PCD.App = application

@@ -257,7 +257,7 @@ Partial Public Class PCDMIS
         Return -1
     End Function
 
-    Private Sub ProbeDataFromResultFile_Tick(sender As Object, e As EventArgs)
+    Private Sub ProbeDataFromResultFile_Tick(sender As Object, e As EventArgs) Handles ProbeDataFromResultFile.Elapsed
         Try
             ' Stopped while working so ticks cannot overlap. It is restarted after the Try, even
             ' when an exception occurred.
@@ -505,51 +505,6 @@ Partial Public Class PCDMIS
         Return New List(Of String)
     End Function
 
-    Public Function GetListOfInstalledPCDMISVersionsWithCLSIDs(ByVal FolderAlleUserSettings As String) As List(Of PCDInformations)
-        Try
-            Dim MyListOfVersions As New List(Of PCDInformations)
-            Dim InfoSatz As New PCDInformations
-            For i As Integer = 8 To 150
-                ' One record per major version. Each match within the same i reuses and updates
-                ' this same object.
-                InfoSatz = New PCDInformations
-                For ii As Integer = 0 To 20
-                    ' Probes the ProgIDs PCDLRN.Application.i.ii and reads the default value of
-                    ' their CLSID key.
-                    InfoSatz.CLSID = My.Computer.Registry.GetValue("HKEY_CLASSES_ROOT" & "\" & "PCDLRN.Application." & i & "." & ii & "\CLSID", "", "No reg key")
-                    If InfoSatz.CLSID <> "No reg key" And IsNothing(InfoSatz.CLSID) = False Then
-                        If i = 8 Or i = 9 Or i = 10 Or i = 11 Then
-                            If ii = 0 Then
-                                InfoSatz.Version = (20) & (i + 5)
-                                MyListOfVersions.Add(InfoSatz)
-                            Else
-                                InfoSatz.Version = (20) & (i + 5) & (" MR") & (ii)
-                                MyListOfVersions.Add(InfoSatz)
-                            End If
-                        Else
-                            If i = 12 Or i = 13 Or i = 14 Or i = 15 Then
-                                If ii = 0 Then
-                                    InfoSatz.Version = (20) & (i + 5)
-                                    MyListOfVersions.Add(InfoSatz)
-                                Else
-                                    InfoSatz.Version = (20) & (i + 5) & (" R") & (ii)
-                                    MyListOfVersions.Add(InfoSatz)
-                                End If
-                            Else
-                                InfoSatz.Version = (20) & (i + 5) & (".") & (ii)
-                                MyListOfVersions.Add(InfoSatz)
-                            End If
-                        End If
-                    End If
-                Next
-            Next
-
-            Return MyListOfVersions
-        Catch ex As Exception
-            DebugdateiSchreibenUndSchliessen(ex.StackTrace, FolderAlleUserSettings)
-        End Try
-        Return New List(Of PCDInformations)
-    End Function
 #End Region
 
 #End Region

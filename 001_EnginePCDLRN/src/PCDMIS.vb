@@ -143,6 +143,8 @@ Partial Public Class PCDMIS
         Dim DebugMode As Boolean = True
         ' Frame 0 is this method, so log lines carry its name.
         Dim Methode As String = (New StackTrace).GetFrame(0).GetMethod.Name
+        ' The probe data timer (ProbeDataFromResultFile) works in the caller's settings folder.
+        sFolderAlleUserSettings = FolderAlleUserSettings
         Try
             ' APPOpen returning True means a PCDLRN process exists, so the code attaches instead
             ' of creating one.

@@ -245,17 +245,17 @@ Module mdlVariablen
 
 #End Region
 
-    Friend FCFParameters As New FCF_Parameter
+    Friend FCFParameters As New PCDMIS.FCFStructur
 
 #End Region
 
     Public IsInRun As Boolean = False
     ''' <summary>
-    ''' ProbesCalDataFromResultFile and ProbeDataFromProbes start as Nothing; assign a list before
-    ''' enumerating or adding.
+    ''' ProbesCalDataFromResultFile and ProbeDataFromProbes start as empty lists that the probe
+    ''' data timer fills.
     ''' </summary>
-    Public ProbesCalDataFromResultFile As List(Of PCDMIS.CalProbeData) = ProbesCalDataFromResultFile
-    Public ProbeDataFromProbes As List(Of PCDMIS.Probe) = ProbeDataFromProbes
+    Public ProbesCalDataFromResultFile As New List(Of PCDMIS.CalProbeData)
+    Public ProbeDataFromProbes As New List(Of PCDMIS.Probe)
 
 #Region "NEWOPERATORS"
 
