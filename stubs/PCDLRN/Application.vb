@@ -135,6 +135,12 @@ Public Class PartPrograms
     ''' <summary>Opens a part program file (ProgramFile format) and makes it the active one.</summary>
     Public Function Open(fileName As String, Optional machineName As String = "") As PartProgram
         Dim data As ProgramFile = ProgramFile.Read(fileName)
+        ' A load-probe command's FILE_NAME names a probe file (beside the program) whose probes it loads.
+        For Each loadProbe As CommandData In data.Commands.Where(Function(c) c.IsLoadProbe)
+            Dim probeFile As String = New Command(Nothing, loadProbe).GetText(ENUM_FIELD_TYPES.FILE_NAME, 0)
+            probeFile = IO.Path.Combine(IO.Path.GetDirectoryName(IO.Path.GetFullPath(fileName)), probeFile)
+            If IO.File.Exists(probeFile) Then data.Probes.AddRange(ProgramFile.Read(probeFile).Probes)
+        Next
         _app.TakeHostData(data.Host)
         Active = New PartProgram(fileName, data)
         Return Active

@@ -25,7 +25,9 @@ Public Class Commands
     Public Function Item(index As Object) As Command
         Dim found As CommandData
         If TypeOf index Is String Then
-            found = If(index = "", Nothing, List.FirstOrDefault(Function(c) c.ID = index OrElse If(c.DisplayID, c.ID) = index))
+            ' "FEATURE:quantity" (a measured quantity of a feature) names the feature.
+            Dim name As String = Split(index, ":")(0)
+            found = If(name = "", Nothing, List.FirstOrDefault(Function(c) c.ID = name OrElse If(c.DisplayID, c.ID) = name))
         Else
             Dim i As Integer = CInt(index)
             found = If(i >= 1 AndAlso i <= List.Count, List(i - 1), Nothing)
@@ -188,9 +190,10 @@ Public Class Command
         Return GetTextEx(type, index, "")
     End Function
 
+    ''' <summary>A field's text. A missing field reads as "", a row past a table's end (index 1 and up) as "False".</summary>
     Public Function GetTextEx(type As ENUM_FIELD_TYPES, index As Integer, ex As String) As String
         Dim f As FieldData = Field(type, index, ex)
-        Return If(f Is Nothing, "", f.Value)
+        Return If(f IsNot Nothing, f.Value, If(index >= 1, "False", ""))
     End Function
 
     Public Function GetToggleValue(type As ENUM_FIELD_TYPES, Optional index As Integer = 0) As Integer
@@ -340,19 +343,19 @@ Public Class DimensionCmd
 
     Public ReadOnly Property Datum1 As String
         Get
-            Return _cmd.GetText(ENUM_FIELD_TYPES.DIM_RPT_DATUM, 1)
+            Return If(_cmd.HasField(ENUM_FIELD_TYPES.DIM_RPT_DATUM, 1), _cmd.GetText(ENUM_FIELD_TYPES.DIM_RPT_DATUM, 1), "")
         End Get
     End Property
 
     Public ReadOnly Property DATUM2 As String
         Get
-            Return _cmd.GetText(ENUM_FIELD_TYPES.DIM_RPT_DATUM, 2)
+            Return If(_cmd.HasField(ENUM_FIELD_TYPES.DIM_RPT_DATUM, 2), _cmd.GetText(ENUM_FIELD_TYPES.DIM_RPT_DATUM, 2), "")
         End Get
     End Property
 
     Public ReadOnly Property Datum3 As String
         Get
-            Return _cmd.GetText(ENUM_FIELD_TYPES.DIM_RPT_DATUM, 3)
+            Return If(_cmd.HasField(ENUM_FIELD_TYPES.DIM_RPT_DATUM, 3), _cmd.GetText(ENUM_FIELD_TYPES.DIM_RPT_DATUM, 3), "")
         End Get
     End Property
 
@@ -372,8 +375,7 @@ Public Class DimensionCmd
 
     ''' <summary>The command whose ID the REF_ID field at this index names; Nothing when none.</summary>
     Public Function GetReferencedFeature(index As Integer) As Command
-        Dim id As String = _cmd.GetText(ENUM_FIELD_TYPES.REF_ID, index)
-        Return If(id = "", Nothing, _cmd.FindCommand(id))
+        Return If(_cmd.HasField(ENUM_FIELD_TYPES.REF_ID, index), _cmd.FindCommand(_cmd.GetText(ENUM_FIELD_TYPES.REF_ID, index)), Nothing)
     End Function
 End Class
 

@@ -17,6 +17,8 @@
 ' (the selector of the ...Ex reads, e.g. "SEG=1"); a Vector's X, Y, Z hold I, J, K. The data of a
 ' dimension command (DimensionCmd) are its fields at index 0 (NOMINAL, F_PLUS_TOL, F_MINUS_TOL,
 ' DIM_MEASURED, ..., AXIS, DIM_RPT_DATUM 1-3, UNIT_TYPE and OUTPUT_TYPE toggles, REF_ID n).
+' A missing field reads as "" (a row past a table's end, index 1 and up, as "False"). A command
+' with IsLoadProbe="true" loads the probes of the file its FILE_NAME field names (beside the program).
 Imports System.Xml.Serialization
 
 <XmlRoot("PartProgram")>
