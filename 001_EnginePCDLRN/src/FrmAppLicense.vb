@@ -66,9 +66,9 @@ Public Class FrmAppLicense
                 Case 1
                     Return lngStr.LanguageStrings.InfoUeber15
                 Case 2
-                    Return lngStr.LanguageStrings.InfoUeber16
-                Case 3
                     Return lngStr.LanguageStrings.InfoUeber25
+                Case 3
+                    Return lngStr.LanguageStrings.InfoUeber16
             End Select
         Catch ex As Exception
             DebugdateiSchreibenUndSchliessen(ex.StackTrace, lngStr.FolderAlleUserSettings, True)

@@ -51,8 +51,8 @@ Public Class FrmLizenz
             Lbl_art.Text = SpracheLizenzArt(LicenseInformations.File.LizenzArt)
 
             'Lizenzoptionen anzeigen
-            Me.Top = 20
-            Me.Left = 20
+            Me.Top = lngStr.Window.Top
+            Me.Left = lngStr.Window.Left
             Dim txtOptions As String
             txtOptions = ""
 

@@ -96,6 +96,9 @@ Namespace AppLicensing
 
 						lic.Valid = ValidateLicFile(lic)
 
+					Else
+						lic.ErrorText = MsgInfo.CommentItIsNotALicenseFile
+						If ShowMsg Then InfoLicenseFalse(MsgInfo.CommentItIsNotALicenseFile, Nothing)
 					End If
 				End If
 
@@ -134,8 +137,8 @@ Namespace AppLicensing
 				End If
 
 				If lic.Version <> MsgInfo.ApplicationMajorVersion Then
-					lic.ErrorText = MsgInfo.CommentFalseSoftwareCodeKey
-					If ShowMsg Then InfoLicenseFalse(MsgInfo.CommentFalseSoftwareCodeKey, Nothing)
+					lic.ErrorText = MsgInfo.CommentApplicationMajorVersionIsHigherThanInLicense
+					If ShowMsg Then InfoLicenseFalse(MsgInfo.CommentApplicationMajorVersionIsHigherThanInLicense, Nothing)
 					Return False
 				End If
 

@@ -20,7 +20,7 @@ Public Interface IRegInfo
 End Interface
 
 Public Class RegInfo
-    Implements IRegInfo
+    Implements IRegInfo, LORROTIX.Automation.IRegInfo
 
 
     ''' <summary>
@@ -28,34 +28,34 @@ Public Class RegInfo
     ''' </summary>
     Private _majorNumber As Integer = -1
     Private _minorNumber As Integer = -1
-    Property Name As String Implements IRegInfo.Name
-    Property ClassId As String Implements IRegInfo.ClassId
-    Property LocalServerPath_x32 As String Implements IRegInfo.LocalServerPath_x32
-    Property LocalServerPath_x64 As String Implements IRegInfo.LocalServerPath_x64
-    Property IsCurrent As Boolean Implements IRegInfo.IsCurrent
-    ReadOnly Property Has32BitServer As Boolean Implements IRegInfo.Has32BitServer
+    Property Name As String Implements IRegInfo.Name, LORROTIX.Automation.IRegInfo.Name
+    Property ClassId As String Implements IRegInfo.ClassId, LORROTIX.Automation.IRegInfo.ClassId
+    Property LocalServerPath_x32 As String Implements IRegInfo.LocalServerPath_x32, LORROTIX.Automation.IRegInfo.LocalServerPath_x32
+    Property LocalServerPath_x64 As String Implements IRegInfo.LocalServerPath_x64, LORROTIX.Automation.IRegInfo.LocalServerPath_x64
+    Property IsCurrent As Boolean Implements IRegInfo.IsCurrent, LORROTIX.Automation.IRegInfo.IsCurrent
+    ReadOnly Property Has32BitServer As Boolean Implements IRegInfo.Has32BitServer, LORROTIX.Automation.IRegInfo.Has32BitServer
         Get
             Return LocalServerPath_x32.Any
         End Get
     End Property
-    ReadOnly Property Has64BitServer As Boolean Implements IRegInfo.Has64BitServer
+    ReadOnly Property Has64BitServer As Boolean Implements IRegInfo.Has64BitServer, LORROTIX.Automation.IRegInfo.Has64BitServer
         Get
             Return LocalServerPath_x64.Any
         End Get
     End Property
-    ReadOnly Property MajorVersionNumber As Integer Implements IRegInfo.MajorVersionNumber
+    ReadOnly Property MajorVersionNumber As Integer Implements IRegInfo.MajorVersionNumber, LORROTIX.Automation.IRegInfo.MajorVersionNumber
         Get
             If _majorNumber < 0 Then ReadVersionNumbers()
             Return _majorNumber
         End Get
     End Property
-    ReadOnly Property MinorVersionNumber As Integer Implements IRegInfo.MinorVersionNumber
+    ReadOnly Property MinorVersionNumber As Integer Implements IRegInfo.MinorVersionNumber, LORROTIX.Automation.IRegInfo.MinorVersionNumber
         Get
             If _minorNumber < 0 Then ReadVersionNumbers()
             Return _minorNumber
         End Get
     End Property
-    ReadOnly Property PCDMISVersionName As String Implements IRegInfo.PCDMISVersionName
+    ReadOnly Property PCDMISVersionName As String Implements IRegInfo.PCDMISVersionName, LORROTIX.Automation.IRegInfo.PCDMISVersionName
         Get
             ' Reading the properties here triggers parsing, so the fields used below are filled;
             ' if either part is unknown, the raw Name is returned.

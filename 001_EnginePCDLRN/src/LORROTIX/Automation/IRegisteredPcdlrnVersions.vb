@@ -8,6 +8,7 @@ Namespace LORROTIX.Automation
 
         ReadOnly Property CurrentVersion As IRegInfo
         ReadOnly Property HasMoreThanOnePCDMIS As Boolean
+        ReadOnly Property RegisterdVersions As List(Of IRegInfo)
         ''' <summary>
         ''' The properties above are read-only; Refresh is the only method this interface offers.
         ''' </summary>
