@@ -17,7 +17,7 @@ Module MdlLicenseLog
          ' ExecutablePath is the host executable, so this is the host's file version.
          Dim AppVers As String = FileVersionInfo.GetVersionInfo(Application.ExecutablePath).FileVersion
          Dim mboard As String = GetMBoardSerial()
-         Dim pcInfo As String = FsoDriveInfo.GetPCInformations()
+         Dim pcInfo As String = GetPCInformations()
          Dim vol0Ser As String = GetVolumeSerial("C")
          Dim macAdr As String = GetMACAddress(True)
 

@@ -6,6 +6,7 @@ Imports System.Diagnostics
 
 Module MdlSystemInfo  '>>> GetPCInformations(), GetHostApplicationName()
 
+#If False Then ' Left out of the build: FsoDriveInfo.GetPCInformations is the one its callers use.
     Public Function GetPCInformations() As String
 
         Dim PCInformations As String
@@ -40,6 +41,7 @@ Module MdlSystemInfo  '>>> GetPCInformations(), GetHostApplicationName()
         Return PCInformations
 
     End Function '<<< GetPCInformations()
+#End If
 
     '>>> GetHostApplicationName()
     Public Function GetHostApplicationName() As String
