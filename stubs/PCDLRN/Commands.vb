@@ -25,7 +25,9 @@ Public Class Commands
     Public Function Item(index As Object) As Command
         Dim found As CommandData
         If TypeOf index Is String Then
-            found = List.FirstOrDefault(Function(c) c.ID = index OrElse c.DisplayID = index)
+            ' "FEATURE:quantity" (a measured quantity of a feature) names the feature.
+            Dim name As String = Split(index, ":")(0)
+            found = If(name = "", Nothing, List.FirstOrDefault(Function(c) c.ID = name OrElse If(c.DisplayID, c.ID) = name))
         Else
             Dim i As Integer = CInt(index)
             found = If(i >= 1 AndAlso i <= List.Count, List(i - 1), Nothing)
@@ -180,16 +182,18 @@ Public Class Command
     End Function
 
     Public Function DoubleValue(type As ENUM_FIELD_TYPES, Optional index As Integer = 0) As Double
-        Return ProgramFile.ToDouble(GetText(type, index))
+        Dim text As String = GetText(type, index)
+        Return If(text = "", 0.0, ProgramFile.ToDouble(text))
     End Function
 
     Public Function GetText(type As ENUM_FIELD_TYPES, Optional index As Integer = 0) As String
         Return GetTextEx(type, index, "")
     End Function
 
+    ''' <summary>A field's text. A missing field reads as "", a row past a table's end (index 1 and up) as "False".</summary>
     Public Function GetTextEx(type As ENUM_FIELD_TYPES, index As Integer, ex As String) As String
         Dim f As FieldData = Field(type, index, ex)
-        Return If(f Is Nothing, "", f.Value)
+        Return If(f IsNot Nothing, f.Value, If(index >= 1, "False", ""))
     End Function
 
     Public Function GetToggleValue(type As ENUM_FIELD_TYPES, Optional index As Integer = 0) As Integer
@@ -262,8 +266,7 @@ Public Class DimensionCmd
     End Sub
 
     Private Function Number(type As ENUM_FIELD_TYPES) As Double
-        Dim text As String = _cmd.GetText(type, 0)
-        Return If(text = "", 0.0, ProgramFile.ToDouble(text))
+        Return _cmd.DoubleValue(type, 0)
     End Function
 
     Public ReadOnly Property IsLocationAxis As Boolean
@@ -340,19 +343,19 @@ Public Class DimensionCmd
 
     Public ReadOnly Property Datum1 As String
         Get
-            Return _cmd.GetText(ENUM_FIELD_TYPES.DIM_RPT_DATUM, 1)
+            Return If(_cmd.HasField(ENUM_FIELD_TYPES.DIM_RPT_DATUM, 1), _cmd.GetText(ENUM_FIELD_TYPES.DIM_RPT_DATUM, 1), "")
         End Get
     End Property
 
     Public ReadOnly Property DATUM2 As String
         Get
-            Return _cmd.GetText(ENUM_FIELD_TYPES.DIM_RPT_DATUM, 2)
+            Return If(_cmd.HasField(ENUM_FIELD_TYPES.DIM_RPT_DATUM, 2), _cmd.GetText(ENUM_FIELD_TYPES.DIM_RPT_DATUM, 2), "")
         End Get
     End Property
 
     Public ReadOnly Property Datum3 As String
         Get
-            Return _cmd.GetText(ENUM_FIELD_TYPES.DIM_RPT_DATUM, 3)
+            Return If(_cmd.HasField(ENUM_FIELD_TYPES.DIM_RPT_DATUM, 3), _cmd.GetText(ENUM_FIELD_TYPES.DIM_RPT_DATUM, 3), "")
         End Get
     End Property
 
@@ -372,8 +375,7 @@ Public Class DimensionCmd
 
     ''' <summary>The command whose ID the REF_ID field at this index names; Nothing when none.</summary>
     Public Function GetReferencedFeature(index As Integer) As Command
-        Dim id As String = _cmd.GetText(ENUM_FIELD_TYPES.REF_ID, index)
-        Return If(id = "", Nothing, _cmd.FindCommand(id))
+        Return If(_cmd.HasField(ENUM_FIELD_TYPES.REF_ID, index), _cmd.FindCommand(_cmd.GetText(ENUM_FIELD_TYPES.REF_ID, index)), Nothing)
     End Function
 End Class
 
