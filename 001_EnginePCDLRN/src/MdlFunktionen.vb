@@ -105,13 +105,20 @@ Module MdlFunktionen
         End Select
     End Function
 
-    ''' <summary>The running host's program folder (ending with a path separator), where its
-    ''' language file lies.</summary>
+    ''' <summary>The host's program folder (ending with a path separator), where its language file
+    ''' lies: the folder of the server registered for the running version's ProgId (for the plain
+    ''' ProgId when no host runs). Nothing when it is not registered.</summary>
     Public Function PCDLRNLanguageInfoFilePath(ByVal FolderAlleUserSettings As String) As String
+        Dim ProgId As String = "PCDLRN.Application"
         Dim App As Object = RunningHost(FolderAlleUserSettings)
-        If App Is Nothing Then Return Nothing
-        Dim Ordner As String = App.Path
-        Return If(Ordner.EndsWith(Path.DirectorySeparatorChar), Ordner, Ordner & Path.DirectorySeparatorChar)
+        If App IsNot Nothing Then ProgId &= $".{App.MajorVersion}.{App.MinorVersion}"
+        Dim Clsid As Object = My.Computer.Registry.GetValue($"HKEY_CLASSES_ROOT\{ProgId}\CLSID", "", Nothing)
+        If Clsid Is Nothing Then Return Nothing
+        Dim Server As String = My.Computer.Registry.GetValue($"HKEY_CLASSES_ROOT\CLSID\{Clsid}\LocalServer32", "", Nothing)
+        If String.IsNullOrEmpty(Server) Then Return Nothing
+        ' The entry may be quoted and carry arguments, e.g. "C:\Prog\PCDLRN.exe" /Automation.
+        Server = If(Server.StartsWith(""""), Server.Split(""""c)(1), Server.Split(" "c)(0))
+        Return Path.GetDirectoryName(Server) & Path.DirectorySeparatorChar
     End Function
 
     ''' <summary>True when the CLSID of the running host's versioned ProgId is the one the plain

@@ -1,0 +1,280 @@
+Imports System.Diagnostics
+Imports System.Linq
+Imports System.Threading
+Imports Microsoft.Win32
+
+''' <summary>
+''' A stand-in host for one test: a running process named PCDLRN and, in this process, its
+''' Application with the given commands and probes open as its part program.
+''' </summary>
+Friend Class TestHost
+    Implements IDisposable
+    Public ReadOnly App As PCDLRN.Application
+    Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N")) & Path.DirectorySeparatorChar
+    Private ReadOnly Procs As New List(Of Process)
+
+    Public Sub New(program As String, Optional withProcess As Boolean = True)
+        Directory.CreateDirectory(Folder)
+        File.WriteAllText(Folder & "prog.xml", $"<PartProgram><Host VersionString=""2019 R1"" MajorVersion=""14"" MinorVersion=""1"" />{program}</PartProgram>")
+        If withProcess Then StartProcess()
+        App = New PCDLRN.Application
+        App.PartPrograms.Open(Folder & "prog.xml")
+    End Sub
+
+    Public Sub StartProcess()
+        Dim count As Integer = Process.GetProcessesByName("PCDLRN").Length
+        Dim exe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "PCDLRN.exe")
+        Dim runner As String = exe, args As String = $"""{Folder}prog.xml"""
+        If Type.GetType("Mono.Runtime") IsNot Nothing Then
+            ' Mono names a process after its runtime's file, so the host runs on a copy named PCDLRN.
+            runner = Path.Combine(Path.GetTempPath(), "PCDLRN")
+            If Not File.Exists(runner) Then Process.Start("cp", $"""{Process.GetCurrentProcess().MainModule.FileName}"" ""{runner}""").WaitForExit()
+            args = $"""{exe}"" {args}"
+        End If
+        Procs.Add(Process.Start(New ProcessStartInfo(runner, args) With {.UseShellExecute = False}))
+        Dim until As Date = Now.AddSeconds(20)
+        Do Until Process.GetProcessesByName("PCDLRN").Length > count OrElse Now > until : Thread.Sleep(50) : Loop
+    End Sub
+
+    Public Function Cmd(id As String) As PCDLRN.Command
+        Return App.ActivePartProgram.Commands.Item(id)
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each p As Process In Procs
+            p.Kill() : p.WaitForExit()
+        Next
+        Directory.Delete(Folder, True)
+    End Sub
+End Class
+
+''' <summary>Registry keys of one registered host version "2019 R1" (14.1), removed again at the end.</summary>
+Friend Class TestRegistry
+    Implements IDisposable
+
+    Public Sub New(Optional probeDir As String = "")
+        Registry.ClassesRoot.CreateSubKey("PCDLRN.Application\CLSID").SetValue("", "{E1}")
+        Registry.ClassesRoot.CreateSubKey("PCDLRN.Application.14.1\CLSID").SetValue("", "{E1}")
+        Registry.ClassesRoot.CreateSubKey("CLSID\{E1}\LocalServer32").SetValue("", "/opt/host/PCDLRN.exe /Automation")
+        With Registry.CurrentUser.CreateSubKey("Software\PCDLRN\2019 R1\Option")
+            .SetValue("LoadProbeUserSearchDirectory", probeDir)
+            .SetValue("Language", "DE")
+        End With
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each k As String In {"PCDLRN.Application", "PCDLRN.Application.14.1", "CLSID\{E1}"}
+            Registry.ClassesRoot.DeleteSubKeyTree(k, False)
+        Next
+        Registry.CurrentUser.DeleteSubKeyTree("Software\PCDLRN", False)
+    End Sub
+End Class
+
+''' <summary>The engine's jobs (PCDMIS, PCDSettings) on the host stand-in, one test per job.</summary>
+<Collection("Host")>
+Public Class EngineTests
+
+    Private Const Feature As String = "<Command Type=""MOVE"" ID=""CIR1"">" &
+        "<Point Type=""FPOINT_TARGETPLANE"" DataSet=""FDATA_DATASET_CALC"" X=""1"" Y=""2"" Z=""3"" />" &
+        "<Point Type=""FPOINT_TARGETPLANE"" DataSet=""FDATA_DATASET_ACTUAL"" X=""1.1"" Y=""2"" Z=""3"" />" &
+        "<Vector Type=""FVECTOR_TARGETPLANE"" DataSet=""FDATA_DATASET_CALC"" Z=""1"" /></Command>"
+    Private Const Distance As String = "<Command Type=""DIMENSION_2D_DISTANCE"" ID=""DIST1"" IsDimension=""true"">" &
+        "<Field Type=""AXIS"" Value=""M"" /><Field Type=""NOMINAL"" Value=""25"" /><Field Type=""DIM_MEASURED"" Value=""25.1"" />" &
+        "<Field Type=""F_PLUS_TOL"" Value=""0.2"" /><Field Type=""F_MINUS_TOL"" Value=""0.1"" /></Command>"
+
+    <Fact>
+    Public Sub Job01_AttachesToTheRunningHostAndNamesItsProgId()
+        Using h As New TestHost("")
+            Assert.Same(h.App, New PCDMIS().PCDMISIsRunning(h.Folder, False, False))
+        End Using
+        Assert.Equal(".14.1", New PCDMIS().PCDLRNApplicationExtentionForRegistrie("", "2019 R1"))
+        Assert.Equal(".16.1", New PCDMIS().PCDLRNApplicationExtentionForRegistrie("", "2021.1"))
+    End Sub
+
+    <Fact>
+    Public Sub Job02_VersionLanguageFileLicenceIdAndClsid()
+        Using h As New TestHost(""), r As New TestRegistry
+            Dim p As New PCDMIS
+            Assert.Equal("2019 R1", p.GetPCDVersion(h.Folder))
+            Assert.Equal("14", p.GetPCDProcess(h.Folder, "Major"))
+            Assert.Equal("/opt/host/Language.dat", p.GetLanguageInfoFile(h.Folder))
+            Assert.Null(p.GetDongleID(h.Folder))  ' the stand-in holds no licence
+            Assert.True(p.IsTheRunningPcdmisVersionMatchToTheCLSIDKey(h.Folder))
+            Registry.ClassesRoot.CreateSubKey("PCDLRN.Application\CLSID").SetValue("", "{E2}")
+            Assert.False(p.IsTheRunningPcdmisVersionMatchToTheCLSIDKey(h.Folder))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Job03_ListsProbesAndTips()
+        Using h As New TestHost("<Probe Name=""PRB1""><Tip ID=""T1A0B0"" Diam=""2"" MeasDiam=""1.996"" PrbRdv=""0.002"" Z=""-50"" /><Tip ID=""T1A90B0"" /></Probe><Probe Name=""EMPTY"" />")
+            Dim probes As List(Of PCDMIS.Probe) = New PCDMIS().ListOfProbes(h.Folder)
+            Assert.Equal("PRB1", probes.Single().ID)  ' a probe without tips is left out
+            Assert.Equal({"T1A0B0", "T1A90B0"}, probes(0).Tips.Select(Function(t) t.ID))
+            Assert.Equal(2.0, probes(0).Tips(0).Diam.Actual, 6)
+            Assert.Equal(-50.0, probes(0).Tips(0).Offsets.Z)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Job04_FeatureNominalAndActualPointAndVector()
+        Using h As New TestHost(Feature)
+            Dim v As PCDMIS.FeatureValues = New PCDMIS().GetFeatureValues(h.Folder, h.Cmd("CIR1"))
+            Assert.Equal({1.0, 2.0, 3.0, 1.1, 1.0}, {v.TX, v.TY, v.TZ, v.X, v.TK})
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Job05_TraceFieldAndCommentOnlyWithTheirAccessCodes()
+        Using h As New TestHost("<Command Type=""MOVE"" ID=""TF1""><TraceField Name=""Operator"" Value=""Max"" /></Command>" &
+                                "<Command Type=""MOVE"" ID=""C1""><Comment Type=""PCD_COMMENT_REPORT""><Line>a</Line><Line>b</Line><Line /><Line>c</Line></Comment></Command>")
+            Dim p As New PCDMIS
+            Dim tf As ClassTracefield = p.TraceFieldCommand(h.Folder, h.Cmd("TF1"), -1, "TRACEFIELD180464")
+            Assert.Equal({"Operator", "Max"}, {tf.Name, tf.Value})
+            Dim c As ClassComment = p.CommentCommand(h.Folder, h.Cmd("C1"), -1, "COMMENT180464")
+            Assert.Equal({"a", "b"}, c.Zeilen)  ' an empty line ends the comment
+            Assert.Equal("PCD_COMMENT_REPORT", c.Typ)
+            Assert.Null(p.TraceFieldCommand(h.Folder, h.Cmd("TF1")).Name)
+            Assert.Null(p.CommentCommand(h.Folder, h.Cmd("C1"), -1, "COMMENT").Zeilen)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Job06_DimensionsOfLocationLegacyAndGeometricToleranceCommands()
+        Using h As New TestHost(Feature &
+            "<Command Type=""DIMENSION_START_LOCATION"" ID=""LOC1"" IsDimension=""true""><Field Type=""REF_ID"" Index=""1"" Value=""CIR1"" /><Field Type=""UNIT_TYPE"" Toggle=""2"" /><Field Type=""OUTPUT_TYPE"" Toggle=""3"" /></Command>" &
+            "<Command Type=""1002"" ID=""LOC1"" IsDimension=""true"" IsLocationAxis=""true""><Field Type=""AXIS"" Value=""X"" /><Field Type=""NOMINAL"" Value=""10"" /><Field Type=""DIM_MEASURED"" Value=""10.02"" /><Field Type=""F_MINUS_TOL"" Value=""0.05"" /></Command>" &
+            Distance &
+            "<Command Type=""GEO_TOLERANCE"" ID=""GEO1"" IsDimension=""true""><Field Type=""SEGMENT_TYPE"" Index=""1"" Toggle=""2"" /><Field Type=""GDT_SYMBOL"" Index=""1"" Toggle=""2"" />" &
+            "<Field Type=""REF_ID"" Index=""1"" Ex=""SEG=1"" Value=""CIR1"" /><Field Type=""DATUM_ID"" Index=""1"" Ex=""SEG=1"" Value=""A"" />" &
+            "<Field Type=""NOMINAL"" Index=""1"" Ex=""SEG=1"" Value=""0"" /><Field Type=""DIM_MEASURED"" Index=""1"" Ex=""SEG=1"" Value=""0.03"" /><Field Type=""UPPER_TOLERANCE"" Index=""1"" Ex=""SEG=1"" Value=""0.1"" /><Field Type=""LINE1_CALLOUT"" Index=""1"" Value=""POS 0.1 A"" /></Command>")
+            Dim p As New PCDMIS
+            Dim cmds As PCDLRN.Commands = h.App.ActivePartProgram.Commands
+            Dim read = Function(i As Integer) p.DimensionCommand(h.Folder, cmds.Item(i), -1, "DIMENSIONS180464", "GEOTOL010321")
+            Assert.Null(read(2))  ' the location header only opens the dimension
+            Dim x As ClassDimension = read(3).Single()
+            Assert.Equal({"LOC1", "CIR1", "X", "XA", "X_LOCATION", "MM", "BOTH"}, {x.ID, x.Feat1, x.AxisLetter, x.AxisLetterExtended, x.DimensionType, x.Unit, x.OutputType})
+            Assert.Equal({10.0, 10.02, -0.05}, {x.Nominal, x.Measured, x.LTol})
+            Dim d As ClassDimension = read(4).Single()
+            Assert.Equal({"DIST1", "2D_DISTANCE"}, {d.ID, d.DimensionType})
+            Assert.True(d.IsLegacyCommand)
+            Assert.Equal(x.DimensionNumber + 1, d.DimensionNumber)
+            Dim g As ClassDimension = read(5).Single()
+            Assert.Equal({"CIR1", "A", "TRUE_DIAM_LOCATION", "POS 0.1 A"}, {g.Feat1, g.Datum1, g.DimensionType, g.Symbol})
+            Assert.Equal({0.03, 0.1}, {g.Measured, g.UTol})
+            Assert.Empty(p.DimensionCommand(h.Folder, cmds.Item(5), -1, "DIMENSIONS180464", "-1"))  ' geometric tolerances need their code
+            Dim offline = p.DimensionCommandForOfflineRoutine(h.Folder, cmds.Item(4), h.App, h.App.ActivePartProgram, cmds, "DIMENSIONS180464", "-1")
+            Assert.Equal(25.1, offline.Single().Measured)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Job07_ChangesTolerancesInTheProgram()
+        Using h As New TestHost(Distance)
+            Dim dp As New PCDMIS.DIMParameters With {.ID = "DIST1", .AxisLetter = "", .Tolerance = New PCDMIS.Tol With {.Upper = "0.3", .Lower = "-0.4"}}
+            Assert.True(New PCDMIS().ChangeTolerances(h.Folder, dp, -1, "DIMENSIONS180464"))
+            Assert.Equal({"0.3", "-0.4"}, {h.Cmd("DIST1").GetText(PCDLRN.ENUM_FIELD_TYPES.F_PLUS_TOL, 0), h.Cmd("DIST1").GetText(PCDLRN.ENUM_FIELD_TYPES.F_MINUS_TOL, 0)})
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Job08_NamesOfGdtSymbolNumbers()
+        Dim p As New PCDMIS
+        Assert.Equal({"TRUE_DIAM_LOCATION", "FLATNESS", "KEYIN", "UNKNOWN DIMENSION TYPE"}, {2, 10, 19, 20}.Select(Function(n) p.FctSelectFCFType(n, "")))
+    End Sub
+
+    <Fact>
+    Public Sub Job09_TimerReadsProbeCalibrationDatesFromResultsFiles()
+        Using h As New TestHost(""), r As New TestRegistry(h.Folder & "probes")
+            Dim dir As String = Directory.CreateDirectory(h.Folder & "probes").FullName
+            File.WriteAllText(Path.Combine(dir, "PRB1.PRB"), "")
+            File.WriteAllLines(Path.Combine(dir, "PRB1.Results"), {"Probe=PRB1=05/12/2023   cal=10:30:00", "X 1.0 Y 2.0 Z 3.0 D 4.0", "T1A0B0", ""})
+            Dim p As New PCDMIS
+            p.PCDMISIsRunning(h.Folder, False, False)
+            p.ProbeDataFromResultFile.Start()
+            Dim until As Date = Now.AddSeconds(20)
+            Do Until p.GetProbesCalDataFromResultFile(h.Folder).Any(Function(c) c.ID = "PRB1") OrElse Now > until : Thread.Sleep(100) : Loop
+            p.ProbeDataFromResultFile.Stop()
+            Dim cal As PCDMIS.CalProbeData = p.GetProbesCalDataFromResultFile(h.Folder).Single(Function(c) c.ID = "PRB1")
+            Assert.Equal({"05/12/2023", "10:30:00", "T1A0B0"}, {cal.Date_, cal.Time_, cal.Tips.Single()})
+            Dim tip As PCDMIS.TipParameters = p.UpdateProbesCalDataWithDataFromResultFile(h.Folder).Single(Function(pr) pr.ID = "PRB1").Tips.Single()
+            Assert.Equal({"T1A0B0", "05/12/2023"}, {tip.ID, tip.CalDate})
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Job10_And14_RegisteredVersionsAndHostSettingsFromTheRegistry()
+        Using r As New TestRegistry
+            Dim p As New PCDMIS
+            Assert.Equal({"2019 R1"}, p.GetListOfInstalledPCDMISVersions(""))
+            Assert.Equal("{E1}", p.GetListOfInstalledPCDMISVersionsWithCLSIDs("").Single(Function(v) v.Version = "2019 R1").CLSID)
+            Assert.Equal({"2019 R1", "14.1"}, {p.GetLastUsedPCDMISVersion(""), p.GetLastUsedPCDMISVersion("", False)})
+            Assert.Equal({"14.1", "2013 MR2", "2021.0"}, {p.ConvertPCDMISVersionStringToVersion("", "2019 R1"), p.ConvertPCDMISVersionToVersionString("", "8.2"), p.ConvertPCDMISVersionToVersionString("", "16.0")})
+            Dim value As String = "none"
+            Assert.True(New PCDSettings().GetPcdmisSetting("", "CURRENT_USER", "Option", "Language", value))
+            Assert.Equal("DE", value)
+            Assert.False(New PCDSettings().GetPcdmisSetting("", "CURRENT_USER", "Option", "Missing", value))
+            Assert.Equal("DE", value)  ' a missing setting leaves the value as it was
+        End Using
+        Assert.Equal("", New PCDMIS().GetLastUsedPCDMISVersion(""))
+    End Sub
+
+    <Fact>
+    Public Sub Job11_ToolMayNotStartTwice()
+        Using h As New TestHost("")
+            Dim p As New PCDMIS
+            Assert.True(p.ApplicationCanBeStart("PCDLRN"))  ' its own process counts once
+            Assert.True(p.ApplicationCanBeStart("CMM Check"))
+            h.StartProcess()
+            Assert.False(p.ApplicationCanBeStart("PCDLRN"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Job12_MissingVariablesAreInsertedAfterTheExistingOnes()
+        Using h As New TestHost("<Command Type=""MOVE"" ID=""START"" /><Command Type=""ASSIGNMENT"" ID=""A1"" IsFlowControl=""true""><Field Type=""DEST_EXPR"" Value=""V1"" /></Command><Command Type=""MOVE"" ID=""END"" />")
+            Dim p As New PCDMIS
+            Assert.False(p.VariablesAreExistingInsideOfPartProgram(h.Folder, New List(Of String) From {"V1", "V2"}, False))
+            Assert.True(p.VariablesAreExistingInsideOfPartProgram(h.Folder, New List(Of String) From {"V1", "V2"}, True))
+            Dim added As PCDLRN.Command = h.App.ActivePartProgram.Commands.Item(3)
+            Assert.Equal({"V2", """"""}, {added.GetText(PCDLRN.ENUM_FIELD_TYPES.DEST_EXPR, 0), added.GetText(PCDLRN.ENUM_FIELD_TYPES.SRC_EXPR, 0)})
+            Assert.True(p.VariablesAreExistingInsideOfPartProgram(h.Folder, New List(Of String) From {"V1", "V2"}, False))
+        End Using
+    End Sub
+
+    <Fact(Skip:="Marshal.ReleaseComObject throws for the stand-in's objects, which are no COM objects; needs a stand-in for it")>
+    Public Sub Job13_ReleasesTheHostAndQuitsIt()
+        Using h As New TestHost("")
+            Dim p As New PCDMIS
+            p.ListOfProbes(h.Folder)
+            Assert.True(p.ReleasePCDMISObjects(h.Folder, True, New PCDMIS.PCD_))
+            Assert.Null(h.App.ActivePartProgram)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ErrorPaths_NoRunningHostUnknownCommandAndEmptyProgram()
+        Using h As New TestHost(Distance, withProcess:=False)
+            Dim p As New PCDMIS
+            Assert.Null(p.PCDMISIsRunning(h.Folder, False, False))
+            Assert.Null(p.PCDMISIsRunning(h.Folder, True, False))  ' without a version it only attaches
+            Assert.Empty(p.ListOfProbes(h.Folder))
+            Assert.Empty(p.DimensionCommand(h.Folder, h.Cmd("DIST1"), -1, "DIMENSIONS180464"))
+            Assert.Null(p.GetPCDVersion(h.Folder))
+        End Using
+        Using h As New TestHost(Distance)
+            Dim p As New PCDMIS
+            Dim dp As New PCDMIS.DIMParameters With {.ID = "NOPE", .Tolerance = New PCDMIS.Tol With {.Upper = "1", .Lower = "1"}}
+            Assert.False(p.ChangeTolerances(h.Folder, dp, -1, "DIMENSIONS180464"))
+            dp.ID = "DIST1"
+            Assert.False(p.ChangeTolerances(h.Folder, dp))  ' wrong access code
+            Assert.Empty(p.DimensionCommand(h.Folder, h.Cmd("DIST1"), -1, "WRONG"))
+        End Using
+        Using h As New TestHost("")
+            Dim p As New PCDMIS
+            Assert.Empty(p.ListOfProbes(h.Folder))
+            Assert.False(p.VariablesAreExistingInsideOfPartProgram(h.Folder, New List(Of String) From {"V1"}, True))
+        End Using
+    End Sub
+
+End Class
