@@ -242,7 +242,7 @@ Public Class EngineTests
         End Using
     End Sub
 
-    <Fact(Skip:="Marshal.ReleaseComObject throws for the stand-in's objects, which are no COM objects; needs a stand-in for it")>
+    <Fact>
     Public Sub Job13_ReleasesTheHostAndQuitsIt()
         Using h As New TestHost("")
             Dim p As New PCDMIS
