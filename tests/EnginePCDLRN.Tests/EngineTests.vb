@@ -22,18 +22,7 @@ Friend Class TestHost
     End Sub
 
     Public Sub StartProcess()
-        Dim count As Integer = Process.GetProcessesByName("PCDLRN").Length
-        Dim exe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "PCDLRN.exe")
-        Dim runner As String = exe, args As String = $"""{Folder}prog.xml"""
-        If Type.GetType("Mono.Runtime") IsNot Nothing Then
-            ' Mono names a process after its runtime's file, so the host runs on a copy named PCDLRN.
-            runner = Path.Combine(Path.GetTempPath(), "PCDLRN")
-            If Not File.Exists(runner) Then Process.Start("cp", $"""{Process.GetCurrentProcess().MainModule.FileName}"" ""{runner}""").WaitForExit()
-            args = $"""{exe}"" {args}"
-        End If
-        Procs.Add(Process.Start(New ProcessStartInfo(runner, args) With {.UseShellExecute = False}))
-        Dim until As Date = Now.AddSeconds(20)
-        Do Until Process.GetProcessesByName("PCDLRN").Length > count OrElse Now > until : Thread.Sleep(50) : Loop
+        Procs.Add(PCDLRN.Host.Start(Folder & "prog.xml"))
     End Sub
 
     Public Function Cmd(id As String) As PCDLRN.Command
