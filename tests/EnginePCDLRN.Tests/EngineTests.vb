@@ -158,6 +158,20 @@ Public Class EngineTests
     End Sub
 
     <Fact>
+    Public Sub Job06_FeatureControlFrameGivesItsFeatureAndSummaryRows()
+        Using h As New TestHost(Feature & "<Command Type=""FEATURE_CONTROL_FRAME"" ID=""FCF1""><Field Type=""GDT_SYMBOL"" Toggle=""2"" /><Field Type=""GDT_SYMBOL"" Index=""1"" Toggle=""2"" />" &
+            "<Field Type=""UNIT_TYPE"" Index=""1"" Toggle=""2"" /><Field Type=""DIM_RPT_DATUM"" Index=""1"" Value=""A"" /><Field Type=""LINE2_FEATNAME"" Index=""1"" Value=""CIR1:POS"" />" &
+            "<Field Type=""LINE2_DEV"" Index=""1"" Value=""0.026"" /><Field Type=""LINE2_PLUSTOL"" Index=""1"" Value=""0.1"" /><Field Type=""SUMMARY_AXIS"" Index=""1"" Value=""TP"" />" &
+            "<Field Type=""SUMMARY_FEAT"" Index=""1"" Value=""CIR1"" /><Field Type=""SUMMARY_MEAS"" Index=""1"" Value=""0.03"" /><Field Type=""SUMMARY_PLUSTOL"" Index=""1"" Value=""0.1"" /></Command>")
+            Dim rows = New PCDMIS().DimensionCommand(h.Folder, h.Cmd("FCF1"), -1, "DIMENSIONS180464", "GEOTOL010321")
+            Assert.Equal({"FCF1", "FCF1"}, rows.Select(Function(r) r.ID))
+            Assert.True(rows.All(Function(r) r.IsFCFCommand))
+            Assert.Equal({0.026, 0.03}, rows.Select(Function(r) r.Measured))
+            Assert.Equal("TP", rows(1).AxisLetter)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Job07_ChangesTolerancesInTheProgram()
         Using h As New TestHost(Distance)
             Dim dp As New PCDMIS.DIMParameters With {.ID = "DIST1", .AxisLetter = "", .Tolerance = New PCDMIS.Tol With {.Upper = "0.3", .Lower = "-0.4"}}
