@@ -33,7 +33,7 @@ Module MdlFunktionen
     ''' <summary>True when a process named ProcessName runs.</summary>
     Public Function APPOpen(ByVal FolderAlleUserSettings As String, ByVal ProcessName As String) As Boolean
         Try
-            Return Process.GetProcessesByName(ProcessName).Length > 0
+            Return ProzesGestartet(ProcessName)
         Catch ex As Exception
             DebugdateiSchreibenUndSchliessen(ex.StackTrace, FolderAlleUserSettings, True)
         End Try

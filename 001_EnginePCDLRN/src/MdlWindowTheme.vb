@@ -117,7 +117,7 @@ Module MdlWindowTheme
     ''' 19.06.2020    2018006   New
     '''</history>
     ''' ------------------------------------------------------------------------------------------
-    Private Function ListControls(ByVal parentControl As Control) As IEnumerable(Of Control)
+    Friend Function ListControls(ByVal parentControl As Control) As IEnumerable(Of Control)
         ' Yields direct children first, then each child's descendants in turn. A control without
         ' children yields nothing, which ends the recursion. Nothing is read until the caller
         ' enumerates.

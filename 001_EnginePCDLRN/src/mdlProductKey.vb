@@ -167,14 +167,10 @@ Module mdlProductKey
     ''' (as WindowTheme does).</summary>
     Public Sub SetLayoutOptionLightStyle(ByVal frm As Form, ByVal LayoutOptionLight As Boolean)
         If Not LayoutOptionLight Then Return
-        Dim all As New List(Of Control) From {frm}
-        Dim i As Integer = 0
-        Do While i < all.Count
-            all(i).BackColor = Color.FromArgb(240, 240, 240)
-            all(i).ForeColor = Color.Black
-            all.AddRange(all(i).Controls.Cast(Of Control)())
-            i += 1
-        Loop
+        For Each ctrl As Control In ListControls(frm).Prepend(frm)
+            ctrl.BackColor = Color.FromArgb(240, 240, 240)
+            ctrl.ForeColor = Color.Black
+        Next
     End Sub
 
 End Module
