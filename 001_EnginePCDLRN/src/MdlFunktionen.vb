@@ -80,11 +80,9 @@ Module MdlFunktionen
     End Function
 
     ''' <summary>Reads Value as a date/time of culture VonKultur and gives it back written in
-    ''' culture NachKultur; empty when Value is no date.</summary>
+    ''' culture NachKultur; throws when Value is no date.</summary>
     Public Function ConvertDateTimeToCulture(ByVal Value As String, ByVal VonKultur As String, ByVal NachKultur As String) As String
-        Dim Datum As Date
-        If Date.TryParse(Value, New CultureInfo(VonKultur), DateTimeStyles.None, Datum) Then Return Datum.ToString(New CultureInfo(NachKultur))
-        Return String.Empty
+        Return Date.Parse(Value, New CultureInfo(VonKultur)).ToString(New CultureInfo(NachKultur))
     End Function
 
     ''' <summary>The running host's Application, or Nothing when no host process runs.</summary>

@@ -96,12 +96,13 @@ Public Class EngineTests
 
     <Fact>
     Public Sub Job03_ListsProbesAndTips()
-        Using h As New TestHost("<Probe Name=""PRB1""><Tip ID=""T1A0B0"" Diam=""2"" MeasDiam=""1.996"" PrbRdv=""0.002"" Z=""-50"" /><Tip ID=""T1A90B0"" /></Probe><Probe Name=""EMPTY"" />")
+        Using h As New TestHost("<Probe Name=""PRB1""><Tip ID=""T1A0B0"" Date=""12/01/2025"" Diam=""2"" MeasDiam=""1.996"" PrbRdv=""0.002"" Z=""-50"" /><Tip ID=""T1A90B0"" /></Probe><Probe Name=""EMPTY"" />")
             Dim probes As List(Of PCDMIS.Probe) = New PCDMIS().ListOfProbes(h.Folder)
             Assert.Equal("PRB1", probes.Single().ID)  ' a probe without tips is left out
             Assert.Equal({"T1A0B0", "T1A90B0"}, probes(0).Tips.Select(Function(t) t.ID))
             Assert.Equal(2.0, probes(0).Tips(0).Diam.Actual, 6)
             Assert.Equal(-50.0, probes(0).Tips(0).Offsets.Z)
+            Assert.Equal({"12/1/2025 12:00:00 AM", "Unknown"}, probes(0).Tips.Select(Function(t) t.CalDate))  ' a tip without a date
         End Using
     End Sub
 

@@ -66,16 +66,16 @@ Public Class LicenceTests
     End Sub
 
     <Fact>
-    Public Sub UnreadableLicenceIsInvalidAndTheWarningShowsWhy()
+    Public Sub UnreadableLicenceIsInvalidWithoutWarningAndOpensTheRequest()
         Dim file = Path.Combine(Path.GetTempPath(), "Unreadable.lic")
         IO.File.WriteAllText(file, "Softwarelizenz NET Version" & vbCr & "4711")
         Dim lic As Licensing.Attributes = Nothing
-        Dim seen = Drive(Sub() lic = New Licensing(AppInfo("Unreadable.lic"), False, True).License)
+        Dim seen = Drive(Sub() lic = New Licensing(AppInfo("Unreadable.lic"), True, True).License)
         IO.File.Delete(file)
         Assert.False(lic.Valid)
-        Assert.Equal("It is not a correct file type", lic.ErrorText)
-        Assert.Contains("[FrmLicWarning] EnginePCDLRN", seen)
-        Assert.Contains("It is not a correct file type", seen)
+        Assert.Null(lic.ErrorText)
+        Assert.DoesNotContain("[FrmLicWarning]", seen)
+        Assert.Contains("[FrmAppLicRequest] License request: TestApp", seen)
     End Sub
 
     <Fact>

@@ -96,9 +96,6 @@ Namespace AppLicensing
 
 						lic.Valid = ValidateLicFile(lic)
 
-					Else
-						lic.ErrorText = MsgInfo.CommentItIsNotALicenseFile
-						If ShowMsg Then InfoLicenseFalse(MsgInfo.CommentItIsNotALicenseFile, Nothing)
 					End If
 				End If
 
