@@ -10,6 +10,8 @@ Public Class Application
     Private Shared _current As Application
     Private _host As New HostData
     Private ReadOnly _parts As PartPrograms
+    ''' <summary>The host process CreateObject started for this Application; Quit ends it.</summary>
+    Friend HostProcess As Diagnostics.Process
 
     Public Sub New()
         _parts = New PartPrograms(Me)
@@ -113,10 +115,12 @@ Public Class Application
         Return defaultValue
     End Function
 
-    ''' <summary>Closes the programs; GetObject then hands out a new, empty host.</summary>
+    ''' <summary>Closes the programs and ends the host process started for it; GetObject then hands
+    ''' out a new, empty host.</summary>
     Public Sub Quit()
         _parts.Active = Nothing
         If _current Is Me Then _current = Nothing
+        If HostProcess IsNot Nothing Then HostProcess.Kill() : HostProcess.WaitForExit() : HostProcess = Nothing
     End Sub
 End Class
 

@@ -1,9 +1,12 @@
-' Stand-in for GetObject as part 001 calls it to attach to the running measuring host
-' (GetObject(, "PCDLRN.Application…")). A Public Module in namespace Engine_PCDLRN is what part
-' 001's unqualified GetObject binds to. While a process named PCDLRN runs, it hands out the host's
-' Application of this process (PCDLRN.Application.Current); otherwise, and for any other object, it
-' does what Microsoft.VisualBasic's GetObject does (which throws "Cannot create ActiveX component"
-' when there is no such object).
+' Stand-ins for GetObject and CreateObject as part 001 calls them to attach to the running measuring
+' host (GetObject(, "PCDLRN.Application…")) or to start it (CreateObject("PCDLRN.Application.<major>.
+' <minor>", "")). A Public Module in namespace Engine_PCDLRN is what part 001's unqualified calls
+' bind to. While a process named PCDLRN runs, GetObject hands out the host's Application of this
+' process (PCDLRN.Application.Current). CreateObject of a host ProgId registered on this PC (a key
+' of that name under HKEY_CLASSES_ROOT) starts the host stand-in with no program open and returns
+' its Application, whose Quit ends that process. Otherwise, and for any other object, both do what
+' Microsoft.VisualBasic's do (which throw "Cannot create ActiveX component" when there is no such
+' object).
 Namespace Global.Engine_PCDLRN
     Public Module HostObject
         Public Function GetObject(Optional PathName As String = Nothing, Optional [Class] As String = Nothing) As Object
@@ -13,6 +16,14 @@ Namespace Global.Engine_PCDLRN
                 Return PCDLRN.Application.Current
             End If
             Return Interaction.GetObject(PathName, [Class])
+        End Function
+
+        Public Function CreateObject(ProgId As String, Optional ServerName As String = "") As Object
+            If Text.RegularExpressions.Regex.IsMatch(ProgId, "^PCDLRN\.Application(\.\d+\.\d+)?$", Text.RegularExpressions.RegexOptions.IgnoreCase) AndAlso
+               Microsoft.Win32.Registry.ClassesRoot.OpenSubKey(ProgId) IsNot Nothing Then
+                Return New PCDLRN.Application With {.HostProcess = PCDLRN.Host.Start()}
+            End If
+            Return Interaction.CreateObject(ProgId, ServerName)
         End Function
     End Module
 End Namespace

@@ -81,6 +81,25 @@ Public Class EngineTests
     End Sub
 
     <Fact>
+    Public Sub Job01_StartsTheHostOfARegisteredVersionAndEndsItOnQuit()
+        Dim folder As String = Path.GetTempPath()
+        Dim p As New PCDMIS
+        Assert.Null(p.PCDMISIsRunning(folder, True, False, "2020 R2"))  ' version not registered
+        Registry.ClassesRoot.CreateSubKey("PCDLRN.Application.15.2").Dispose()
+        Try
+            Dim app As PCDLRN.Application = p.PCDMISIsRunning(folder, True, False, "2020 R2")
+            Assert.NotNull(app)
+            Assert.NotEmpty(Process.GetProcessesByName("PCDLRN"))
+            Assert.Same(app, p.PCDMISIsRunning(folder, False, False))
+            Assert.True(p.ReleasePCDMISObjects(folder, True, New PCDMIS.PCD_))
+            Assert.Empty(Process.GetProcessesByName("PCDLRN"))
+            Assert.Null(p.PCDMISIsRunning(folder, False, False))
+        Finally
+            Registry.ClassesRoot.DeleteSubKeyTree("PCDLRN.Application.15.2", False)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Job02_VersionLanguageFileLicenceIdAndClsid()
         Using h As New TestHost(""), r As New TestRegistry
             Dim p As New PCDMIS
