@@ -19,14 +19,14 @@ Module Program
         ' 1. The host's part: the host process, and the program opened in its Application.
         Dim hostProcess As Process = PCDLRN.Host.Start(programFile)
         Try
-            Dim hostApp As Object = CreateObject("PCDLRN.Application")
+            Dim hostApp As Object = Interaction.CreateObject("PCDLRN.Application")
             hostApp.PartPrograms.Open(programFile)
 
             ' 2. The licence check, as a calling program makes it at its start.
             Dim appInfo As New License.MSGBoxComments_ApplicationInformations With {
                 .FolderAlleUserSettings = folder,
-                .ApplicationPath = Reflection.Assembly.GetExecutingAssembly().Location,
-                .LicenseOrLicenseRequestFile = folder & "EngineExample.lic",
+                .ApplicationPath = IO.Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly().Location) & IO.Path.DirectorySeparatorChar,
+                .LicenseOrLicenseRequestFile = "EngineExample.lic",
                 .CodeKeyForReadLicenseOrLicenseRequest = 100,
                 .ApplicationMajorVersion = 1}
             Dim licence As New AppLicensing.Licensing(appInfo, False, False)
