@@ -26,21 +26,20 @@ Module GdtSymbolResolver
                End If
             End If
          Catch ex As Exception
-            ' Runs only when the tolerance path throws. If that path just finds nothing, execution
-            ' goes straight to LegacySymbol.
-            Dim fType = {ENUM_FIELD_TYPES.LINE1_CALLOUT, ENUM_FIELD_TYPES.LINE2_CALLOUT, ENUM_FIELD_TYPES.LINE3_CALLOUT}.
-                    FirstOrDefault(Function(x) Not String.IsNullOrWhiteSpace(cmmd.GetText(x, segmentIndex)))
-
-
-            ' FirstOrDefault yields 0 when all three lines are blank, so this skips to
-            ' LegacySymbol.
-            If CInt(fType) > 0 Then
-               Return cmmd.GetText(fType, segmentIndex)
-
-            End If
          End Try
+         ' Runs when the tolerance path throws or finds no callout.
+         Dim fType = {ENUM_FIELD_TYPES.LINE1_CALLOUT, ENUM_FIELD_TYPES.LINE2_CALLOUT, ENUM_FIELD_TYPES.LINE3_CALLOUT}.
+                 FirstOrDefault(Function(x) Not String.IsNullOrWhiteSpace(cmmd.GetText(x, segmentIndex)))
+
+
+         ' FirstOrDefault yields 0 when all three lines are blank, so this skips to
+         ' LegacySymbol.
+         If CInt(fType) > 0 Then
+            Return cmmd.GetText(fType, segmentIndex)
+
+         End If
       Catch ex As Exception
-         Debugger.Break()
+         If Debugger.IsAttached Then Debugger.Break()
       End Try
 
       Return LegacySymbol(cDim)

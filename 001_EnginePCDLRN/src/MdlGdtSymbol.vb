@@ -10,8 +10,8 @@ Module MdlGdtSymbol
             If cmmd Is Nothing Then
                 Return Nothing
             End If
-            ' Any failure on the late-bound tolerance path falls through to reading the three
-            ' callout text lines instead.
+            ' A failure on the late-bound tolerance path, or no callout there, falls through to
+            ' reading the three callout text lines instead.
             Try
                 If CObj(cmmd).IsToleranceCommand Then
                     Dim tolerance As Object = CObj(cmmd).ToleranceCommand
@@ -22,16 +22,16 @@ Module MdlGdtSymbol
                     End If
                 End If
             Catch ex As Exception
-                Dim fields = {PCDLRN.ENUM_FIELD_TYPES.LINE1_CALLOUT, PCDLRN.ENUM_FIELD_TYPES.LINE2_CALLOUT, PCDLRN.ENUM_FIELD_TYPES.LINE3_CALLOUT}
-                Dim myField = fields.FirstOrDefault(Function(x) Not String.IsNullOrWhiteSpace(cmmd.GetText(x, segmentIndex)))
-                ' When no callout line has text, FirstOrDefault yields zero and the check falls
-                ' through to the legacy symbol.
-                If myField > 0 Then
-                    Return cmmd.GetText(myField, segmentIndex)
-                End If
             End Try
+            Dim fields = {PCDLRN.ENUM_FIELD_TYPES.LINE1_CALLOUT, PCDLRN.ENUM_FIELD_TYPES.LINE2_CALLOUT, PCDLRN.ENUM_FIELD_TYPES.LINE3_CALLOUT}
+            Dim myField = fields.FirstOrDefault(Function(x) Not String.IsNullOrWhiteSpace(cmmd.GetText(x, segmentIndex)))
+            ' When no callout line has text, FirstOrDefault yields zero and the check falls
+            ' through to the legacy symbol.
+            If myField > 0 Then
+                Return cmmd.GetText(myField, segmentIndex)
+            End If
         Catch ex As Exception
-            Stop
+            If Debugger.IsAttached Then Stop
         End Try
         Return LegacySymbol(cDim)
     End Function

@@ -402,7 +402,7 @@ Partial Public Class PCDMIS
                         End If
                         lines.Add(commentCmd.GetLine(lineIndex))
                     Loop
-                    result.Typ = commentCmd.CommentType.ToString()
+                    If result.Typ Is Nothing Then result.Typ = commentCmd.CommentType.ToString()
                     result.Zeilen = lines
                     ' Numbered one past the current counter, like trace fields.
                     result.DimensionNumber = iDimensionCounter + 1

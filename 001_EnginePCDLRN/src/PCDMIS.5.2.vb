@@ -132,7 +132,7 @@ Partial Public Class PCDMIS
                 ' End Ermittlung der Caliper-Dimensionen
                 '----------------------------------------------------------------------
 
-                If Cmmd.IsDimension And Cmmd.Type <> OBTYPE.DATDEF_COMMAND Then
+                If (Cmmd.IsDimension Or IsthicknessGage) And Cmmd.Type <> OBTYPE.DATDEF_COMMAND Then
 
                     ' The later branches and the header cache read their values from PCD.DimCmd,
                     ' so it must be set before the type dispatch.
@@ -351,7 +351,7 @@ Partial Public Class PCDMIS
                                             .Nominal = Cmmd(PCDLRN.ENUM_FIELD_TYPES.NOMINAL)
                                             .Measured = Cmmd(PCDLRN.ENUM_FIELD_TYPES.DIM_MEASURED)
                                             .UTol = Cmmd(PCDLRN.ENUM_FIELD_TYPES.F_PLUS_TOL)
-                                            .LTol = Cmmd(PCDLRN.ENUM_FIELD_TYPES.F_MINUS_TOL)
+                                            .LTol = -Cmmd(PCDLRN.ENUM_FIELD_TYPES.F_MINUS_TOL)
                                             .Deviation = Cmmd(PCDLRN.ENUM_FIELD_TYPES.DIM_DEVIATION)
                                             .OutOfTol = Cmmd(PCDLRN.ENUM_FIELD_TYPES.DIM_OUTTOL)
                                             .Skipped = Cmmd.Skipped
@@ -401,7 +401,7 @@ Partial Public Class PCDMIS
 
                                 Select Case Cmmd.Type
 
-                                    Case OBTYPE.REFERENCE_TEMPERATURE
+                                    Case OBTYPE.READ_TEMPERATURE
 
                                         sMyActualUnits = "C"
 

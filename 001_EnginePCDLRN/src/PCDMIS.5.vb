@@ -120,7 +120,7 @@ Partial Public Class PCDMIS
             End If
             ' Datum definitions also count as dimensions but are excluded, so they fall through to
             ' the final return.
-            If Cmmd.IsDimension And Not Cmmd.Type = OBTYPE.DATDEF_COMMAND Then
+            If (Cmmd.IsDimension Or IsthicknessGage) And Not Cmmd.Type = OBTYPE.DATDEF_COMMAND Then
                 'OPEN dimCMD AS PCD GUIDE COMMAND AND COPY MEM TO OUTPUT VEHICLE
                 PCD.DimCmd = Cmmd.DimensionCommand
                 Select Case Cmmd.Type
@@ -297,7 +297,7 @@ Partial Public Class PCDMIS
                                         .Nominal = Cmmd(ENUM_FIELD_TYPES.NOMINAL, 0)
                                         .Measured = Cmmd(ENUM_FIELD_TYPES.DIM_MEASURED, 0)
                                         .UTol = Cmmd(ENUM_FIELD_TYPES.F_PLUS_TOL, 0)
-                                        .LTol = Cmmd(ENUM_FIELD_TYPES.F_MINUS_TOL, 0)
+                                        .LTol = -CDbl(Cmmd(ENUM_FIELD_TYPES.F_MINUS_TOL, 0))
                                         .Deviation = Cmmd(ENUM_FIELD_TYPES.DIM_DEVIATION, 0)
                                         .OutOfTol = Cmmd(ENUM_FIELD_TYPES.DIM_OUTTOL, 0)
                                         .Skipped = Cmmd.Skipped

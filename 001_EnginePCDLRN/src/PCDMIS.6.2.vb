@@ -65,9 +65,9 @@ Partial Public Class PCDMIS
 
             For i = 0 To linesList.Count - 1
 
-                ' Lines whose first character is "?" are skipped. The first other line is
-                ' returned.
-                If Not Asc(linesList(i)) = 63 Then Return linesList(i)
+                ' Empty lines and lines whose first character is "?" are skipped. The first
+                ' other line is returned.
+                If linesList(i) <> "" AndAlso Not Asc(linesList(i)) = 63 Then Return linesList(i)
 
             Next
 

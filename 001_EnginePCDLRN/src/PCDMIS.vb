@@ -184,12 +184,10 @@ Partial Public Class PCDMIS
                     Case DebugMode
                         Select Case PCDMISVersionForStart
                             Case Nothing
-                                ' Without a version this still only attaches and never starts a
-                                ' process. Only the versioned branch creates a new instance.
-                                PCD.App = GetObject(, "PCDLRN.Application")
+                                ' Without a version the unversioned class is created. The empty
+                                ' second argument creates the object on the local machine.
+                                PCD.App = CreateObject("PCDLRN.Application", "")
                             Case Else
-                                ' The empty second argument creates the object on the local
-                                ' machine.
                                 PCD.App = CreateObject("PCDLRN.Application" & PCDLRNApplicationExtentionForRegistrie(FolderAlleUserSettings, PCDMISVersionForStart), "")
                         End Select
                         PCD.App.WaitUntilReady(10)
@@ -435,8 +433,8 @@ Partial Public Class PCDMIS
                                         CommentList.Add(pComment.GetLine(iCounterCommentLine))
                                 End Select
                             Loop
-                            ' Typ ends up as the enum member name of CommentType.
-                            CommentString.Typ = pComment.CommentType.ToString
+                            ' A comment type not listed above keeps the enum member name.
+                            If CommentString.Typ Is Nothing Then CommentString.Typ = pComment.CommentType.ToString
                             CommentString.Zeilen = CommentList
                             CommentString.DimensionNumber = iDimensionCounter + 1
                             CommentCommand = CommentString

@@ -86,6 +86,7 @@ Public Class EngineTests
         Dim p As New PCDMIS
         Assert.Null(p.PCDMISIsRunning(folder, True, False, "2020 R2"))  ' version not registered
         Registry.ClassesRoot.CreateSubKey("PCDLRN.Application.15.2").Dispose()
+        Registry.ClassesRoot.CreateSubKey("PCDLRN.Application").Dispose()
         Try
             Dim app As PCDLRN.Application = p.PCDMISIsRunning(folder, True, False, "2020 R2")
             Assert.NotNull(app)
@@ -94,8 +95,11 @@ Public Class EngineTests
             Assert.True(p.ReleasePCDMISObjects(folder, True, New PCDMIS.PCD_))
             Assert.Empty(Process.GetProcessesByName("PCDLRN"))
             Assert.Null(p.PCDMISIsRunning(folder, False, False))
+            Assert.NotNull(p.PCDMISIsRunning(folder, True, False))  ' without a version: the unversioned class
+            Assert.True(p.ReleasePCDMISObjects(folder, True, New PCDMIS.PCD_))
         Finally
             Registry.ClassesRoot.DeleteSubKeyTree("PCDLRN.Application.15.2", False)
+            Registry.ClassesRoot.DeleteSubKeyTree("PCDLRN.Application", False)
         End Try
     End Sub
 
@@ -142,7 +146,7 @@ Public Class EngineTests
             Assert.Equal({"Operator", "Max"}, {tf.Name, tf.Value})
             Dim c As ClassComment = p.CommentCommand(h.Folder, h.Cmd("C1"), -1, "COMMENT180464")
             Assert.Equal({"a", "b"}, c.Zeilen)  ' an empty line ends the comment
-            Assert.Equal("PCD_COMMENT_REPORT", c.Typ)
+            Assert.Equal("Report", c.Typ)
             Assert.Null(p.TraceFieldCommand(h.Folder, h.Cmd("TF1")).Name)
             Assert.Null(p.CommentCommand(h.Folder, h.Cmd("C1"), -1, "COMMENT").Zeilen)
         End Using
@@ -188,6 +192,19 @@ Public Class EngineTests
             Assert.True(rows.All(Function(r) r.IsFCFCommand))
             Assert.Equal({0.026, 0.03}, rows.Select(Function(r) r.Measured))
             Assert.Equal("TP", rows(1).AxisLetter)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Job06_ThicknessGageDistanceTakesThePlaneAndItsLowerToleranceNegative()
+        Using h As New TestHost("<Command Type=""THICKNESS_GAGE"" ID=""TG1"" /><Command Type=""CONSTRUCT_PLANE"" ID=""PLN1""><Field Type=""UNIT_TYPE"" Toggle=""2"" /></Command>" & Distance)
+            Dim p As New PCDMIS
+            Dim read = Function(id As String) p.DimensionCommand(h.Folder, h.Cmd(id), -1, "DIMENSIONS180464")
+            Assert.Null(read("TG1"))
+            Assert.Null(read("PLN1"))
+            Dim d As ClassDimension = read("DIST1").Single()
+            Assert.Equal({"PLN1", "MM"}, {d.ID, d.Unit})
+            Assert.Equal(-0.1, d.LTol)
         End Using
     End Sub
 
@@ -280,7 +297,7 @@ Public Class EngineTests
         Using h As New TestHost(Distance, withProcess:=False)
             Dim p As New PCDMIS
             Assert.Null(p.PCDMISIsRunning(h.Folder, False, False))
-            Assert.Null(p.PCDMISIsRunning(h.Folder, True, False))  ' without a version it only attaches
+            Assert.Null(p.PCDMISIsRunning(h.Folder, True, False))  ' no host class registered
             Assert.Empty(p.ListOfProbes(h.Folder))
             Assert.Empty(p.DimensionCommand(h.Folder, h.Cmd("DIST1"), -1, "DIMENSIONS180464"))
             Assert.Null(p.GetPCDVersion(h.Folder))
