@@ -114,8 +114,8 @@ Module MdlFunctions
                                 sLines(i) = String.Empty
                                 For i2 As Integer = 0 To sLine.Length - 1
                                     If sLine(i2) <> String.Empty Then
-                                        Dim lString As String = sLine(i2).Split(ChrW(20))(0)
                                         sLine(i2) = sLine(i2).Replace(",", ".")
+                                        Dim lString As String = sLine(i2).Split(ChrW(20))(0)
                                         Dim lVal As String = (CDbl(lString) - CDbl(sK2101.Item(i2))).ToString("0.00000")
                                         sLine(i2) = sLine(i2).Replace(lString, lVal) + ChrW(15)
 
@@ -160,7 +160,7 @@ Module MdlFunctions
                 End If
             End If
 
-            Using outputFile As New StreamWriter(sSavePath, False)
+            Using outputFile As New StreamWriter(sSavePath, False, System.Text.Encoding.Default)
                 outputFile.WriteLine(String.Join(vbCrLf, sLines))
             End Using
 
