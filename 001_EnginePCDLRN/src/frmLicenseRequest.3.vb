@@ -91,7 +91,7 @@ Public Class frmLicenseRequest
                         ' The option list is filled only for these code keys. For 102206 and every
                         ' other key it stays empty.
                         Case 25, 3568, 6453, 51172, 140509, 160476, 180464, 14061983, 14661921, 18041964, 19640418
-                            For Each expr As String In MSGBoxComments_ApplicationInformations_LanguageStrings.LanguageStrings.AdditionalOptions
+                            For Each expr As String In If(MSGBoxComments_ApplicationInformations_LanguageStrings.LanguageStrings.AdditionalOptions, New List(Of String))
                                 ' Entries starting with { or } are skipped, so list indexes are
                                 ' positions in the filtered list. The indexes saved on submit
                                 ' refer to this same filtered list.
@@ -163,8 +163,10 @@ Public Class frmLicenseRequest
     Private Sub EntryMissed(descript As String, ctr As Control)
         Try
             ' The new TopMost owner keeps the message above this dialog, which is TopMost itself.
-            MessageBox.Show(New Form With {.TopMost = True}, "Not all the required informations are available!" & vbCrLf &
+            Using owner As New Form With {.TopMost = True}
+                MessageBox.Show(owner, "Not all the required informations are available!" & vbCrLf &
                                       String.Format("<{0}>", descript), "Information missing", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            End Using
             ctr.Focus()
         Catch ex As Exception
             DebugdateiSchreibenUndSchliessen(ex.StackTrace, "")
