@@ -88,10 +88,11 @@
             ' Serialisierungsvorgang
             Dim mySerializer As New System.Xml.Serialization.XmlSerializer(GetType(CollectionComments))
 
+            Dim myWriter As System.IO.StreamWriter = Nothing
             Try
 
                 ' Textdatei zum Schreiben öffnen
-                Dim myWriter As New System.IO.StreamWriter(FullFileName)
+                myWriter = New System.IO.StreamWriter(FullFileName)
 
                 ' Objekt in XML-Datei serialisieren
                 mySerializer.Serialize(myWriter, Me)
@@ -102,6 +103,11 @@
                 ' Datei schließen
                 myWriter.Close()
             Catch ex As Exception
+                ' Close the file on failure too; closing flushes and can throw again, e.g. on a full disk.
+                Try
+                    If myWriter IsNot Nothing Then myWriter.Dispose()
+                Catch
+                End Try
                 ' Any failure while opening or writing returns False instead of throwing.
                 Return False
             End Try
@@ -116,12 +122,13 @@
         ''' </summary>
         Public Shared Function XmlDeserializeComments(ByVal FullFileName As String) As CollectionComments
             Dim obj As Object
+            Dim myReader As System.IO.StreamReader = Nothing
 
             Try
 
                 ' Serialisierungsvorgang
                 Dim mySerializer As New System.Xml.Serialization.XmlSerializer(GetType(CollectionComments))
-                Dim myReader As New System.IO.StreamReader(FullFileName)
+                myReader = New System.IO.StreamReader(FullFileName)
 
                 ' XML-Datei deserialisieren
                 obj = mySerializer.Deserialize(myReader)
@@ -136,6 +143,7 @@
                 ' through to End Function.
                 XmlDeserializeComments = CType(obj, CollectionComments)
             Catch ex As Exception
+                If myReader IsNot Nothing Then myReader.Dispose()
                 Return New CollectionComments
 
             End Try

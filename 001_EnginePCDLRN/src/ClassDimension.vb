@@ -522,6 +522,11 @@ End Class
             stream.Dispose()
             stream.Close()
         Catch ex As Exception
+            ' Close the file on failure too; closing flushes and can throw again, e.g. on a full disk.
+            Try
+                If stream IsNot Nothing Then stream.Dispose()
+            Catch
+            End Try
             XMLSerializeMerkmale = False
             Exit Function
         End Try
@@ -550,6 +555,7 @@ End Class
             ' CollectionDimensions.
             RC = obj
         Catch ex As Exception
+            If fs IsNot Nothing Then fs.Dispose()
             'Ist gewollt !!!
         End Try
         Return RC

@@ -105,6 +105,11 @@ End Class
             stream.Dispose()
             stream.Close()
         Catch ex As Exception
+            ' Close the file on failure too; closing flushes and can throw again, e.g. on a full disk.
+            Try
+                If stream IsNot Nothing Then stream.Dispose()
+            Catch
+            End Try
             XMLSerializePartData = False
             Exit Function
         End Try
@@ -130,6 +135,7 @@ End Class
             fs = Nothing
             RC = obj
         Catch ex As Exception
+            If fs IsNot Nothing Then fs.Dispose()
             Dim NewC As New CollectionPartData
             XmlDeserializePartData = NewC
             Exit Function

@@ -93,6 +93,11 @@ End Class
             stream.Dispose()
             stream.Close()
         Catch ex As Exception
+            ' Close the file on failure too; closing flushes and can throw again, e.g. on a full disk.
+            Try
+                If stream IsNot Nothing Then stream.Dispose()
+            Catch
+            End Try
             XMLSerializeTracefields = False
             Exit Function
         End Try
@@ -117,6 +122,7 @@ End Class
             fs = Nothing
             RC = obj
         Catch ex As Exception
+            If fs IsNot Nothing Then fs.Dispose()
             'Ist gewollt !!!
         End Try
         Return RC
