@@ -80,7 +80,7 @@ Public Class FrmApplicationInfo
             Dim strBetaVersion As String = If(BetaVersion, " BETA", "")
             If boolCountOfString Then Return String.Format("{0}{1}", ProductVersion, strBetaVersion)
             Dim fileVersionInfo As FileVersionInfo = FileVersionInfo.GetVersionInfo(Application.ExecutablePath)
-            Return String.Format("{0}.{1}.{2} {3}", fileVersionInfo.FileMinorPart, fileVersionInfo.FileBuildPart, fileVersionInfo.FilePrivatePart, strBetaVersion)
+            Return String.Format("{0}.{1}.{2}.{3} {4}", fileVersionInfo.FileMajorPart, fileVersionInfo.FileMinorPart, fileVersionInfo.FileBuildPart, fileVersionInfo.FilePrivatePart, strBetaVersion)
         Catch ex As Exception
             DebugdateiSchreibenUndSchliessen(ex.StackTrace, "", True)
         End Try

@@ -143,7 +143,9 @@ Public Class CustomRadioButton
                         ' outlining it.
                         If uncheckedSolidStyleField Then
                             'Outter
-                            g.FillEllipse(New SolidBrush(outterColor), outterBox)
+                            Using outterBrush As New SolidBrush(outterColor)
+                                g.FillEllipse(outterBrush, outterBox)
+                            End Using
                         Else
                             outterPen.Color = outterColor
                             g.DrawEllipse(outterPen, outterBox)
