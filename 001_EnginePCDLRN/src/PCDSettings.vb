@@ -93,7 +93,8 @@ Public Class PCDSettings
                         ' and the catch returns False.
                         strWert = My.Computer.Registry.GetValue(strPfad, EntryName, "No key")
                 End Select
-                If strWert = "No key" Then
+                ' GetValue returns Nothing when the key itself is absent, which is a miss as well.
+                If strWert = "No key" Or IsNothing(strWert) Then
                     ' On a miss the caller's value stays as it was, so it works as the default.
                     DeterminedValue = DeterminedValue
                     Return False
