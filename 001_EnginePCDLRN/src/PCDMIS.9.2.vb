@@ -459,10 +459,9 @@ Partial Public Class PCDMIS
                     Dim CurrCmd As Integer
 
                     CurrCmd = 1
-                    ' The loop stops before examining command MaxCmds itself, or earlier once the
-                    ' number of matches equals the number of requested IDs. Commands are indexed
-                    ' from 1.
-                    Do Until CurrCmd = MaxCmds Or ListOfExistingVariables.Count = ListOfVariablesID.Count
+                    ' The loop stops after examining command MaxCmds itself, or earlier once no
+                    ' requested ID is missing. Commands are indexed from 1.
+                    Do Until CurrCmd > MaxCmds Or CreateListOfNotExistingVariables(ListOfVariablesID).Count = 0
                         PCD.Cmd = PCD.Cmds.Item(CurrCmd)
 
                         If PCD.Cmd.IsFlowControl Then

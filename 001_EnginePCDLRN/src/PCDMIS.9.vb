@@ -347,9 +347,9 @@ Partial Public Class PCDMIS
                             End If
                     End Select
                     Dim CommandRowNr As Integer = 1
-                    ' Commands are read from index 1 up to iMaxCmds - 1. The scan stops early once
-                    ' as many matches are collected as names were requested.
-                    Do Until CommandRowNr = iMaxCmds Or ListOfExistingVariables.Count = ListOfVariablesID.Count 'If we already found all Variables than exit
+                    ' Commands are read from index 1 up to iMaxCmds. The scan stops early once no
+                    ' requested name is missing.
+                    Do Until CommandRowNr > iMaxCmds Or CreateListOfNotExistingVariables(ListOfVariablesID).Count = 0 'If we already found all Variables than exit
                         PCD.Cmd = PCD.Cmds.Item(CommandRowNr)
                         If PCD.Cmd.IsFlowControl Then 'Find all Flowcontrol Variables (o.k becuase User Variables could only created Inside and Outside Of AutoExec)
                             SearchVariableName = PCD.Cmd.FlowControlCommand.GetLeftSideOfExpression

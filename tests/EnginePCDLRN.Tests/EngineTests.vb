@@ -263,6 +263,9 @@ Public Class EngineTests
             Assert.Equal({"V2", """"""}, {added.GetText(PCDLRN.ENUM_FIELD_TYPES.DEST_EXPR, 0), added.GetText(PCDLRN.ENUM_FIELD_TYPES.SRC_EXPR, 0)})
             Assert.True(p.VariablesAreExistingInsideOfPartProgram(h.Folder, New List(Of String) From {"V1", "V2"}, False))
         End Using
+        Using h As New TestHost("<Command Type=""MOVE"" ID=""START"" /><Command Type=""ASSIGNMENT"" ID=""A1"" IsFlowControl=""true""><Field Type=""DEST_EXPR"" Value=""V1"" /></Command><Command Type=""ASSIGNMENT"" ID=""A2"" IsFlowControl=""true""><Field Type=""DEST_EXPR"" Value=""V1"" /></Command><Command Type=""ASSIGNMENT"" ID=""A3"" IsFlowControl=""true""><Field Type=""DEST_EXPR"" Value=""V2"" /></Command><Command Type=""MOVE"" ID=""END"" />")
+            Assert.True(New PCDMIS().VariablesAreExistingInsideOfPartProgram(h.Folder, New List(Of String) From {"V1", "V2"}, False))  ' V1 assigned twice before V2
+        End Using
     End Sub
 
     <Fact>
