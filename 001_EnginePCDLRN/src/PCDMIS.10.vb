@@ -154,8 +154,8 @@ Partial Public Class PCDMIS
     Public Structure FitParameter_
         Dim TK As String
         Dim Index As Integer
-        Dim UTol As Integer
-        Dim LTol As Integer
+        Dim UTol As Double
+        Dim LTol As Double
     End Structure
 
     Public Structure PCDInformations

@@ -267,6 +267,7 @@ Partial Public Class PCDMIS
         Dim iPosAtIndex As Integer
         Dim sFile As String
         Dim pfad As String
+        Dim filNum As Integer
 
         Try
             GetFitParameter = New FitParameter_
@@ -290,7 +291,7 @@ Partial Public Class PCDMIS
                 ' The table is Files\<letters in lower case>.tol next to the assembly, so "H" and
                 ' "h" share one table.
                 If System.IO.File.Exists(sFile) Then
-                    Dim filNum As Integer = FreeFile()
+                    filNum = FreeFile()
                     Dim sLine As String
 
                     'Datei öffnen und auslesen
@@ -315,7 +316,7 @@ Partial Public Class PCDMIS
                         Select Case IsNumeric(nSplit(0))
                             Case False
                                 If Nominal > 0 AndAlso Nominal <= CDbl(nSplit(1)) Then
-                                    Dim iLTol, iUTol As Integer
+                                    Dim iLTol, iUTol As Double
                                     Try
                                         ' Grade Index takes its upper value from column 2*Index
                                         ' and its lower value from column 2*Index+1, so grade 7
@@ -323,7 +324,7 @@ Partial Public Class PCDMIS
                                         ' gives 0 through the inner Try.
                                         Select Case IsNumeric(nSplit(2 * .Index + 1))
                                             Case True
-                                                iLTol = CInt(nSplit(2 * .Index + 1)) / 1000
+                                                iLTol = CDbl(nSplit(2 * .Index + 1)) / 1000
                                             Case False
                                                 iLTol = 0
                                         End Select
@@ -333,7 +334,7 @@ Partial Public Class PCDMIS
                                     Try
                                         Select Case IsNumeric(nSplit(2 * .Index))
                                             Case True
-                                                iUTol = CInt(nSplit(2 * .Index)) / 1000
+                                                iUTol = CDbl(nSplit(2 * .Index)) / 1000
                                             Case False
                                                 iUTol = 0
                                         End Select
@@ -366,11 +367,11 @@ Partial Public Class PCDMIS
                                 ' matches.
                                 If Nominal > CDbl(nSplit(0)) Then
                                     If Nominal <= CDbl(nSplit(1)) Then
-                                        Dim iLTol, iUTol As Integer
+                                        Dim iLTol, iUTol As Double
                                         Try
                                             Select Case IsNumeric(nSplit(2 * .Index + 1))
                                                 Case True
-                                                    iLTol = CInt(nSplit(2 * .Index + 1)) / 1000
+                                                    iLTol = CDbl(nSplit(2 * .Index + 1)) / 1000
                                                 Case False
                                                     iLTol = 0
                                             End Select
@@ -380,7 +381,7 @@ Partial Public Class PCDMIS
                                         Try
                                             Select Case IsNumeric(nSplit(2 * .Index))
                                                 Case True
-                                                    iUTol = CInt(nSplit(2 * .Index)) / 1000
+                                                    iUTol = CDbl(nSplit(2 * .Index)) / 1000
                                                 Case False
                                                     iUTol = 0
                                             End Select
@@ -414,6 +415,7 @@ Partial Public Class PCDMIS
             Exit Function
         Catch ex As Exception
             DebugdateiSchreibenUndSchliessen(ex.StackTrace, FolderAlleUserSettings, True)
+            If filNum > 0 Then FileClose(filNum)
             ' On error a fresh FitParameter_ is returned, so TK and Index are lost as well.
             Return New FitParameter_
         End Try

@@ -224,8 +224,8 @@ Partial Public Class PCDMIS
     ''' the executable. A missing file or no matching row gives 0 for both tolerances.
     ''' </summary>
     Private Function GetFitParameter(ByVal FolderAlleUserSettings As String, ByVal ToleranceCode As String, ByVal Nominal As Double) As FitParameter_
-        Dim m_LowerTol As Integer
-        Dim m_UpperTol As Integer
+        Dim m_LowerTol As Double
+        Dim m_UpperTol As Double
         Try
             Dim m_FitPar = New FitParameter_
             ' Every non-digit character goes into TK wherever it stands. Index then takes the
@@ -268,7 +268,7 @@ Partial Public Class PCDMIS
                                         ' column throws and is caught as 0.
                                         Select Case IsNumeric(Split(aCurrentLine, vbTab)(2 * (m_FitPar.Index) + 1))
                                             Case False : m_LowerTol = 0
-                                            Case True : m_LowerTol = CInt(CInt(Split(aCurrentLine, vbTab)(2 * (m_FitPar.Index) + 1)) / 1000)
+                                            Case True : m_LowerTol = CDbl(Split(aCurrentLine, vbTab)(2 * (m_FitPar.Index) + 1)) / 1000
                                         End Select
                                     Catch ex As Exception
                                         m_LowerTol = 0
@@ -278,7 +278,7 @@ Partial Public Class PCDMIS
                                     Try
                                         Select Case IsNumeric(Split(aCurrentLine, vbTab)(2 * (m_FitPar.Index)))
                                             Case False : m_UpperTol = 0
-                                            Case True : m_UpperTol = CInt(CInt(Split(aCurrentLine, vbTab)(2 * (m_FitPar.Index))) / 1000)
+                                            Case True : m_UpperTol = CDbl(Split(aCurrentLine, vbTab)(2 * (m_FitPar.Index))) / 1000
                                         End Select
                                     Catch ex As Exception
                                         m_UpperTol = 0
@@ -309,7 +309,7 @@ Partial Public Class PCDMIS
                                     Try
                                         Select Case IsNumeric(Split(aCurrentLine, vbTab)(2 * (m_FitPar.Index) + 1))
                                             Case False : m_LowerTol = 0
-                                            Case True : m_LowerTol = CInt(CInt(Split(aCurrentLine, vbTab)(2 * (m_FitPar.Index) + 1)) / 1000)
+                                            Case True : m_LowerTol = CDbl(Split(aCurrentLine, vbTab)(2 * (m_FitPar.Index) + 1)) / 1000
                                         End Select
                                     Catch ex As Exception
                                         m_LowerTol = 0
@@ -319,7 +319,7 @@ Partial Public Class PCDMIS
                                     Try
                                         Select Case IsNumeric(Split(aCurrentLine, vbTab)(2 * (m_FitPar.Index)))
                                             Case False : m_UpperTol = 0
-                                            Case True : m_UpperTol = CInt(CInt(Split(aCurrentLine, vbTab)(2 * (m_FitPar.Index))) / 1000)
+                                            Case True : m_UpperTol = CDbl(Split(aCurrentLine, vbTab)(2 * (m_FitPar.Index))) / 1000
                                         End Select
                                     Catch ex As Exception
                                         m_UpperTol = 0

@@ -280,9 +280,9 @@ Partial Public Class PCDMIS
                                             Case False
                                                 LTol = 0
                                             Case True
-                                                ' Cells are whole numbers divided by 1000, so a cell
+                                                ' Cells are micrometres divided by 1000, so a cell
                                                 ' of -21 gives -0.021.
-                                                LTol = CType(Split(Lesezeile, vbTab)(2 * GetFitParameter.Index + 1), Integer) / 1000
+                                                LTol = CType(Split(Lesezeile, vbTab)(2 * GetFitParameter.Index + 1), Double) / 1000
                                         End Select
                                     Catch ex As Exception
                                         LTol = 0
@@ -293,7 +293,7 @@ Partial Public Class PCDMIS
                                             Case False
                                                 UTol = 0
                                             Case True
-                                                UTol = CType(Split(Lesezeile, vbTab)(2 * GetFitParameter.Index), Integer) / 1000
+                                                UTol = CType(Split(Lesezeile, vbTab)(2 * GetFitParameter.Index), Double) / 1000
                                         End Select
                                     Catch ex As Exception
                                         UTol = 0
@@ -330,7 +330,7 @@ Partial Public Class PCDMIS
                                             Case False
                                                 LTol = 0
                                             Case True
-                                                LTol = CType(Split(Lesezeile, vbTab)(2 * GetFitParameter.Index + 1), Integer) / 1000
+                                                LTol = CType(Split(Lesezeile, vbTab)(2 * GetFitParameter.Index + 1), Double) / 1000
                                         End Select
                                     Catch ex As Exception
                                         LTol = 0
@@ -341,7 +341,7 @@ Partial Public Class PCDMIS
                                             Case False
                                                 UTol = 0
                                             Case True
-                                                UTol = CType(Split(Lesezeile, vbTab)(2 * GetFitParameter.Index), Integer) / 1000
+                                                UTol = CType(Split(Lesezeile, vbTab)(2 * GetFitParameter.Index), Double) / 1000
                                         End Select
                                     Catch ex As Exception
                                         UTol = 0
@@ -381,6 +381,7 @@ Partial Public Class PCDMIS
         Catch ex As Exception
 
             DebugdateiSchreibenUndSchliessen(ex.StackTrace, "", True)
+            If FreeFileNr > 0 Then FileClose(FreeFileNr)
         End Try
 
         Return Nothing

@@ -199,19 +199,19 @@ Partial Public Class PCDMIS
                     If Not IsNumeric(Strings.Split(Line, vbTab)(0)) Then
                         If Nominal > 0 Then
                             If Nominal <= CDbl(Strings.Split(Line, vbTab)(1)) Then
-                                Dim LTol As Integer
-                                Dim UTol As Integer
+                                Dim LTol As Double
+                                Dim UTol As Double
                                 Try
                                     ' For Index 7, column 15 holds the lower deviation and column
                                     ' 14 the upper. A row too short for that column, or a
                                     ' non-numeric cell, gives 0 instead of failing the lookup.
-                                    If Not IsNumeric(Strings.Split(Line, vbTab)(2 * FitPara.Index + 1)) Then LTol = 0 Else If IsNumeric(Strings.Split(Line, vbTab)(2 * FitPara.Index + 1)) Then LTol = CInt(CInt(Strings.Split(Line, vbTab)(2 * FitPara.Index + 1)) / 1000)
+                                    If Not IsNumeric(Strings.Split(Line, vbTab)(2 * FitPara.Index + 1)) Then LTol = 0 Else If IsNumeric(Strings.Split(Line, vbTab)(2 * FitPara.Index + 1)) Then LTol = CDbl(Strings.Split(Line, vbTab)(2 * FitPara.Index + 1)) / 1000
                                 Catch ex As Exception
                                     LTol = 0
                                 End Try
 
                                 Try
-                                    If Not IsNumeric(Strings.Split(Line, vbTab)(2 * FitPara.Index)) Then UTol = 0 Else If IsNumeric(Strings.Split(Line, vbTab)(2 * FitPara.Index)) Then UTol = CInt(CInt(Strings.Split(Line, vbTab)(2 * FitPara.Index)) / 1000)
+                                    If Not IsNumeric(Strings.Split(Line, vbTab)(2 * FitPara.Index)) Then UTol = 0 Else If IsNumeric(Strings.Split(Line, vbTab)(2 * FitPara.Index)) Then UTol = CDbl(Strings.Split(Line, vbTab)(2 * FitPara.Index)) / 1000
                                 Catch ex As Exception
                                     UTol = 0
                                 End Try
@@ -236,16 +236,16 @@ Partial Public Class PCDMIS
                             ' first matching row wins, so rows must run in ascending size order.
                             If Nominal > CDbl(Strings.Split(Line, vbTab)(0)) Then
                                 If Nominal <= CDbl(Strings.Split(Line, vbTab)(1)) Then
-                                    Dim LTol As Integer
-                                    Dim UTol As Integer
+                                    Dim LTol As Double
+                                    Dim UTol As Double
                                     Try
-                                        If Not IsNumeric(Strings.Split(Line, vbTab)(2 * FitPara.Index + 1)) Then LTol = 0 Else If IsNumeric(Strings.Split(Line, vbTab)(2 * FitPara.Index + 1)) Then LTol = CInt(CInt(Strings.Split(Line, vbTab)(2 * FitPara.Index + 1)) / 1000)
+                                        If Not IsNumeric(Strings.Split(Line, vbTab)(2 * FitPara.Index + 1)) Then LTol = 0 Else If IsNumeric(Strings.Split(Line, vbTab)(2 * FitPara.Index + 1)) Then LTol = CDbl(Strings.Split(Line, vbTab)(2 * FitPara.Index + 1)) / 1000
                                     Catch ex As Exception
                                         LTol = 0
                                     End Try
 
                                     Try
-                                        If Not IsNumeric(Strings.Split(Line, vbTab)(2 * FitPara.Index)) Then UTol = 0 Else If IsNumeric(Strings.Split(Line, vbTab)(2 * FitPara.Index)) Then UTol = CInt(CInt(Strings.Split(Line, vbTab)(2 * FitPara.Index)) / 1000)
+                                        If Not IsNumeric(Strings.Split(Line, vbTab)(2 * FitPara.Index)) Then UTol = 0 Else If IsNumeric(Strings.Split(Line, vbTab)(2 * FitPara.Index)) Then UTol = CDbl(Strings.Split(Line, vbTab)(2 * FitPara.Index)) / 1000
                                     Catch ex As Exception
                                         UTol = 0
                                     End Try

@@ -123,8 +123,8 @@ Partial Public Class PCDMIS
     Public Structure FitParameter_
         Public TK As String
         Public Index As Integer
-        Public UTol As Integer
-        Public LTol As Integer
+        Public UTol As Double
+        Public LTol As Double
     End Structure
 
     Public Structure TolValues
