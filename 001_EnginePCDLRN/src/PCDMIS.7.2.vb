@@ -207,10 +207,9 @@ Optional CommandIndex As Integer = -1
                             .AxisLetterExtended = AxisLetterEx(dim1)
                             .IsGEOTOLCommand = True
                             .DimensionType = GeoDimType(Cmmd)
-                            .Nominal = Cmmd.GetTextEx(ENUM_FIELD_TYPES.NOMINAL, j, $"SEG={i}")
-                            ' Measured and tolerance values go through CheckDouble, so unreadable
-                            ' text becomes 0 and is listed in the debug log. Nominal is stored as
-                            ' read.
+                            .Nominal = CheckDouble(currentDimensionID, "NOM", Cmmd.GetTextEx(ENUM_FIELD_TYPES.NOMINAL, j, $"SEG={i}"))
+                            ' Nominal, measured and tolerance values go through CheckDouble, so
+                            ' unreadable text becomes 0 and is listed in the debug log.
                             .Measured = CheckDouble(currentDimensionID, "MEAS", Cmmd.GetTextEx(ENUM_FIELD_TYPES.DIM_MEASURED, j, $"SEG={i}"))
                             .UTol = CheckDouble(currentDimensionID, "UTOL", Cmmd.GetTextEx(ENUM_FIELD_TYPES.UPPER_TOLERANCE, j, $"SEG={i}"))
                             .LTol = DimensionMinusTolerance(Cmmd, ENUM_FIELD_TYPES.LOWER_TOLERANCE, j, True, $"SEG={i}")
@@ -264,11 +263,10 @@ Optional CommandIndex As Integer = -1
                                         .Deviation = Cmmd.GetTextEx(ENUM_FIELD_TYPES.REPORT_LABEL_DEV, j, $"SEG={i}").Split(vbLf)(r)
                                     Catch ex As Exception
                                     End Try
-
-                                    ' Unlike the three reads above, this one has no local Try. A
-                                    ' missing line here leaves through the outer Catch, and the
-                                    ' whole call then returns an empty list.
-                                    .AxisLetter = Cmmd.GetTextEx(ENUM_FIELD_TYPES.REPORT_LABEL_AXIS, j, $"SEG={i}").Split(vbLf)(r)
+                                    Try
+                                        .AxisLetter = Cmmd.GetTextEx(ENUM_FIELD_TYPES.REPORT_LABEL_AXIS, j, $"SEG={i}").Split(vbLf)(r)
+                                    Catch ex As Exception
+                                    End Try
                                     .AxisLetterExtended = AxisLetterEx(dim1)
                                     ' Axis letters not listed here get neither DimensionType nor
                                     ' Symbol from this block.
@@ -336,7 +334,7 @@ Optional CommandIndex As Integer = -1
                             .AxisLetterExtended = AxisLetterEx(dim1)
                             .IsGEOTOLCommand = True
                             .DimensionType = GeoDimType(Cmmd)
-                            .Nominal = Cmmd.GetTextEx(ENUM_FIELD_TYPES.NOMINAL, j, $"SEG={i}")
+                            .Nominal = CheckDouble(currentDimensionID, "NOM", Cmmd.GetTextEx(ENUM_FIELD_TYPES.NOMINAL, j, $"SEG={i}"))
                             .Measured = CheckDouble(currentDimensionID, "MEAS", Cmmd.GetTextEx(ENUM_FIELD_TYPES.DIM_MEASURED, j, $"SEG={i}"))
                             .UTol = CheckDouble(currentDimensionID, "UTOL", Cmmd.GetTextEx(ENUM_FIELD_TYPES.UPPER_TOLERANCE, j, $"SEG={i}"))
                             .OutOfTol = CheckDouble(currentDimensionID, "OOT", Cmmd.GetTextEx(ENUM_FIELD_TYPES.DIM_OUTTOL, j, $"SEG={i}"))

@@ -231,10 +231,7 @@ Partial Public Class PCDMIS
 
                             .DimensionType = GeoDimType(Cmmd)
 
-                            ' Nominal goes through CDbl instead of CheckDouble, so text that is
-                            ' not a number is not zeroed. It ends the whole call through the outer
-                            ' Catch.
-                            .Nominal = CDbl(Cmmd.GetTextEx(PCDLRN.ENUM_FIELD_TYPES.NOMINAL, i, $"SEG={j}"))
+                            .Nominal = CheckDouble(dimensionId, "NOM", Cmmd.GetTextEx(PCDLRN.ENUM_FIELD_TYPES.NOMINAL, i, $"SEG={j}"))
                             .Measured = CheckDouble(dimensionId, "MEAS", Cmmd.GetTextEx(PCDLRN.ENUM_FIELD_TYPES.DIM_MEASURED, i, $"SEG={j}"))
                             .UTol = CheckDouble(dimensionId, "UTOL", Cmmd.GetTextEx(PCDLRN.ENUM_FIELD_TYPES.UPPER_TOLERANCE, i, $"SEG={j}"))
                             .LTol = DimensionMinusTolerance(Cmmd, PCDLRN.ENUM_FIELD_TYPES.LOWER_TOLERANCE, i, True, $"SEG={j}")
@@ -303,10 +300,11 @@ Partial Public Class PCDMIS
                                     Catch ex As Exception
 
                                     End Try
-                                    ' This read has no local Try. A text with fewer than tolIndex
-                                    ' + 1 lines leaves through the outer Catch, and the caller
-                                    ' gets an empty list.
-                                    .AxisLetter = Cmmd.GetTextEx(PCDLRN.ENUM_FIELD_TYPES.REPORT_LABEL_AXIS, i, $"SEG={j}").Split(Chr(10))(tolIndex)
+                                    Try
+                                        .AxisLetter = Cmmd.GetTextEx(PCDLRN.ENUM_FIELD_TYPES.REPORT_LABEL_AXIS, i, $"SEG={j}").Split(Chr(10))(tolIndex)
+                                    Catch ex As Exception
+
+                                    End Try
                                     .AxisLetterExtended = AxisLetterEx(xDimension)
 
                                     ' Only these letters set DimensionType and Symbol. Any other
@@ -398,7 +396,7 @@ Partial Public Class PCDMIS
                             .DimensionType = GeoDimType(Cmmd)
                             ' This block sets no LTol, Deviation or Bonus, so they keep their
                             ' defaults.
-                            .Nominal = Cmmd.GetTextEx(PCDLRN.ENUM_FIELD_TYPES.NOMINAL, i, $"SEG={j}")
+                            .Nominal = CheckDouble(dimensionId, "NOM", Cmmd.GetTextEx(PCDLRN.ENUM_FIELD_TYPES.NOMINAL, i, $"SEG={j}"))
                             .Measured = CheckDouble(dimensionId, "MEAS", Cmmd.GetTextEx(PCDLRN.ENUM_FIELD_TYPES.DIM_MEASURED, i, $"SEG={j}"))
                             .UTol = CheckDouble(dimensionId, "UTOL", Cmmd.GetTextEx(PCDLRN.ENUM_FIELD_TYPES.UPPER_TOLERANCE, i, $"SEG={j}"))
                             .OutOfTol = CheckDouble(dimensionId, "OOT", Cmmd.GetTextEx(PCDLRN.ENUM_FIELD_TYPES.DIM_OUTTOL, i, $"SEG={j}"))

@@ -156,7 +156,10 @@ Public Class EngineTests
             Distance &
             "<Command Type=""GEO_TOLERANCE"" ID=""GEO1"" IsDimension=""true""><Field Type=""SEGMENT_TYPE"" Index=""1"" Toggle=""2"" /><Field Type=""GDT_SYMBOL"" Index=""1"" Toggle=""2"" />" &
             "<Field Type=""REF_ID"" Index=""1"" Ex=""SEG=1"" Value=""CIR1"" /><Field Type=""DATUM_ID"" Index=""1"" Ex=""SEG=1"" Value=""A"" />" &
-            "<Field Type=""NOMINAL"" Index=""1"" Ex=""SEG=1"" Value=""0"" /><Field Type=""DIM_MEASURED"" Index=""1"" Ex=""SEG=1"" Value=""0.03"" /><Field Type=""UPPER_TOLERANCE"" Index=""1"" Ex=""SEG=1"" Value=""0.1"" /><Field Type=""LINE1_CALLOUT"" Index=""1"" Value=""POS 0.1 A"" /></Command>")
+            "<Field Type=""NOMINAL"" Index=""1"" Ex=""SEG=1"" Value=""0"" /><Field Type=""DIM_MEASURED"" Index=""1"" Ex=""SEG=1"" Value=""0.03"" /><Field Type=""UPPER_TOLERANCE"" Index=""1"" Ex=""SEG=1"" Value=""0.1"" /><Field Type=""LINE1_CALLOUT"" Index=""1"" Value=""POS 0.1 A"" /></Command>" &
+            "<Command Type=""GEO_TOLERANCE"" ID=""GEO2"" IsDimension=""true""><Field Type=""SEGMENT_TYPE"" Index=""1"" Toggle=""7"" /><Field Type=""REF_ID"" Index=""1"" Ex=""SEG=1"" Value=""CIR1"" /><Field Type=""REF_ID"" Index=""2"" Ex=""SEG=1"" Value=""CIR1"" />" &
+            "<Field Type=""REPORT_LABEL_AXIS"" Index=""1"" Ex=""SEG=1"" Value=""X&#10;TP"" /><Field Type=""REPORT_LABEL_AXIS"" Index=""2"" Ex=""SEG=1"" Value=""TP"" /></Command>" &
+            "<Command Type=""GEO_TOLERANCE"" ID=""GEO3"" IsDimension=""true""><Field Type=""SEGMENT_TYPE"" Index=""1"" Toggle=""2"" /><Field Type=""REF_ID"" Index=""1"" Ex=""SEG=1"" Value=""CIR1"" /><Field Type=""NOMINAL"" Index=""1"" Ex=""SEG=1"" Value="""" /></Command>")
             Dim p As New PCDMIS
             Dim cmds As PCDLRN.Commands = h.App.ActivePartProgram.Commands
             Dim read = Function(i As Integer) p.DimensionCommand(h.Folder, cmds.Item(i), -1, "DIMENSIONS180464", "GEOTOL010321")
@@ -172,6 +175,8 @@ Public Class EngineTests
             Assert.Equal({"CIR1", "A", "TRUE_DIAM_LOCATION", "POS 0.1 A"}, {g.Feat1, g.Datum1, g.DimensionType, g.Symbol})
             Assert.Equal({0.03, 0.1}, {g.Measured, g.UTol})
             Assert.Empty(p.DimensionCommand(h.Folder, cmds.Item(5), -1, "DIMENSIONS180464", "-1"))  ' geometric tolerances need their code
+            Assert.Equal({"X", "TP", "TP", Nothing}, read(6).Select(Function(r) r.AxisLetter))  ' the second feature's shorter axis list loses no rows
+            Assert.Equal(0.0, read(7).Single().Nominal)  ' an empty segment nominal reads as 0
             Dim offline = p.DimensionCommandForOfflineRoutine(h.Folder, cmds.Item(4), h.App, h.App.ActivePartProgram, cmds, "DIMENSIONS180464", "-1")
             Assert.Equal(25.1, offline.Single().Measured)
         End Using
