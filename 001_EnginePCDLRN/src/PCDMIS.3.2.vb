@@ -195,8 +195,7 @@ Partial Public Class PCDMIS
                                     If SetLineChangeTolerances(DimensionParameter) Then Return True
                                 Loop
                             Case Else
-                                SetLineChangeTolerances(DimensionParameter)
-                                Return True
+                                Return SetLineChangeTolerances(DimensionParameter)
                         End Select
 
                     End If
@@ -241,9 +240,8 @@ Partial Public Class PCDMIS
 
                                                 NewToleranzValue = mdlVariablen.PCD.Cmd.PutText(TolUpper, ENUM_FIELD_TYPES.F_PLUS_TOL, I)
                                                 NewToleranzValue = mdlVariablen.PCD.Cmd.PutText(TolLower, ENUM_FIELD_TYPES.F_MINUS_TOL, I)
-
+                                                Return True
                                         End Select
-                                        Return True
                                     End If
                                 Next 'all rows has the same composite FCF symbol 
 
@@ -379,10 +377,9 @@ Partial Public Class PCDMIS
                         End Select
                     Case OBTYPE.ASME_SIZE_COMMAND
                         TolValues = GetDataFrom_ASME_SIZE_COMMAND(mdlVariablen.PCD.Cmd, 1049)
-                        ' The result for 1050 replaces the one for 1049, and it sets
-                        ' AxisLetter to "LOCAL". ASME size lines therefore match only a
-                        ' requested "LOCAL" or an empty letter.
-                        TolValues = GetDataFrom_ASME_SIZE_COMMAND(mdlVariablen.PCD.Cmd, 1050)
+                        ' Unless the modifier letter of 1049 matches, the result for 1050
+                        ' (AxisLetter "LOCAL") replaces it.
+                        If TolValues.AxisLetter <> DimensionParameter.AxisLetter Then TolValues = GetDataFrom_ASME_SIZE_COMMAND(mdlVariablen.PCD.Cmd, 1050)
 
                         TolValues.Nominal = TolValues.Nominal
                         TolValues.Plus = TolValues.Plus

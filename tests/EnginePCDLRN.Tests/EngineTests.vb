@@ -193,10 +193,21 @@ Public Class EngineTests
 
     <Fact>
     Public Sub Job07_ChangesTolerancesInTheProgram()
-        Using h As New TestHost(Distance)
+        Using h As New TestHost(Feature & Distance & "<Command Type=""ASME_SIZE_COMMAND"" ID=""SZ1"" IsDimension=""true""><Field Type=""MODIFIER_LIST"" Index=""1"" Value=""LP"" /></Command>" &
+            "<Command Type=""FEATURE_CONTROL_FRAME"" ID=""FCF1""><Field Type=""GDT_SYMBOL"" Index=""1"" Toggle=""2"" /><Field Type=""LINE2_FEATNAME"" Index=""1"" Value=""CIR1:M"" />" &
+            "<Field Type=""LINE2_FEATNAME"" Index=""2"" Value=""CIR1:D"" /><Field Type=""SIZE_SYMBOL"" Index=""2"" Toggle=""1"" /></Command>")
+            Dim p As New PCDMIS
             Dim dp As New PCDMIS.DIMParameters With {.ID = "DIST1", .AxisLetter = "", .Tolerance = New PCDMIS.Tol With {.Upper = "0.3", .Lower = "-0.4"}}
-            Assert.True(New PCDMIS().ChangeTolerances(h.Folder, dp, -1, "DIMENSIONS180464"))
+            Assert.True(p.ChangeTolerances(h.Folder, dp, -1, "DIMENSIONS180464"))
             Assert.Equal({"0.3", "-0.4"}, {h.Cmd("DIST1").GetText(PCDLRN.ENUM_FIELD_TYPES.F_PLUS_TOL, 0), h.Cmd("DIST1").GetText(PCDLRN.ENUM_FIELD_TYPES.F_MINUS_TOL, 0)})
+            dp.AxisLetter = "X"  ' DIST1's axis is M: nothing is written
+            Assert.False(p.ChangeTolerances(h.Folder, dp, -1, "DIMENSIONS180464"))
+            dp.ID = "SZ1" : dp.AxisLetter = "LP"  ' an ASME size by its modifier letter
+            Assert.True(p.ChangeTolerances(h.Folder, dp, -1, "DIMENSIONS180464"))
+            Assert.Equal("0.3", h.Cmd("SZ1").GetText(PCDLRN.ENUM_FIELD_TYPES.UPPER_TOLERANCE, 0))
+            dp.ID = "FCF1" : dp.AxisLetter = ""  ' a runout frame whose first row is no D/R row
+            Assert.True(p.ChangeTolerances(h.Folder, dp, -1, "DIMENSIONS180464"))
+            Assert.Equal("0.3", h.Cmd("FCF1").GetText(PCDLRN.ENUM_FIELD_TYPES.F_PLUS_TOL, 2))
         End Using
     End Sub
 
