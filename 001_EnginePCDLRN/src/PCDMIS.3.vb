@@ -57,7 +57,7 @@ Partial Public Class PCDMIS
                                     ' "-1" becomes "1". The same conversion is repeated before
                                     ' every write below.
                                     If PCD.App.ActivePartProgram.PartProgramSettings.MinusTolerancesShowNegative = False Then
-                                        Lower = CInt(Lower) * -1
+                                        Lower = CDbl(Lower) * -1
                                         Lower = CStr(Lower)
                                     End If
 
@@ -90,9 +90,8 @@ Partial Public Class PCDMIS
 
                                 Loop
                             Case Else
-                                ' True is returned here whatever the helper reports.
-                                SetLineChangeTolerances(DimensionParameter)
-                                Return True
+                                ' True is returned here only when the helper changed the line.
+                                Return SetLineChangeTolerances(DimensionParameter)
                         End Select
 
                     End If
@@ -133,8 +132,8 @@ Partial Public Class PCDMIS
                                     End Select
 
 
-                                    ' A matching W or M row still returns True, although only D
-                                    ' and R rows are written.
+                                    ' Only D and R rows are written; a matching W or M row is
+                                    ' passed over.
                                     If Tol.AxisLetter = DimensionParameter.AxisLetter Or DimensionParameter.AxisLetter = String.Empty Then
                                         Select Case Tol.AxisLetter
 
@@ -143,17 +142,16 @@ Partial Public Class PCDMIS
                                                 Dim Lower = DimensionParameter.Tolerance.Lower
 
                                                 If PCD.App.ActivePartProgram.PartProgramSettings.MinusTolerancesShowNegative = False Then
-                                                    Lower = CInt(Lower) * -1
+                                                    Lower = CDbl(Lower) * -1
                                                     Lower = CStr(Lower)
                                                 End If
 
                                                 Error_Renamed = PCD.Cmd.PutText(Upper, ENUM_FIELD_TYPES.F_PLUS_TOL, intFCF)
                                                 Error_Renamed = PCD.Cmd.PutText(Lower, ENUM_FIELD_TYPES.F_MINUS_TOL, intFCF)
-
+                                                Return True
                                             Case Else
 
                                         End Select
-                                        Return True
                                     End If
                                 Next intFCF
 
@@ -178,7 +176,7 @@ Partial Public Class PCDMIS
                                                     Dim Lower = DimensionParameter.Tolerance.Lower
 
                                                     If PCD.App.ActivePartProgram.PartProgramSettings.MinusTolerancesShowNegative = False Then
-                                                        Lower = CInt(Lower) * -1
+                                                        Lower = CDbl(Lower) * -1
                                                         Lower = CStr(Lower)
                                                     End If
 
@@ -260,7 +258,7 @@ Partial Public Class PCDMIS
                 ' The sign conversion happens once here, so every branch below writes the same
                 ' Upper and Lower.
                 If PCD.App.ActivePartProgram.PartProgramSettings.MinusTolerancesShowNegative = False Then
-                    Lower = CInt(Lower) * -1
+                    Lower = CDbl(Lower) * -1
                     Lower = CStr(Lower)
                 End If
 
@@ -306,7 +304,7 @@ Partial Public Class PCDMIS
                         Dim Temp As New TolValues
 
                         Temp = GetDataFrom_ASME_SIZE_COMMAND(PCD.Cmd, 1049)
-                        Temp = GetDataFrom_ASME_SIZE_COMMAND(PCD.Cmd, 1050)
+                        If Temp.AxisLetter <> DimensionParameter.AxisLetter Then Temp = GetDataFrom_ASME_SIZE_COMMAND(PCD.Cmd, 1050)
                         Tol.Nominal = Temp.Nominal
                         Tol.Plus = Temp.Plus
                         Tol.Minus = Temp.Minus
