@@ -79,7 +79,7 @@ Partial Public Class PCDMIS
                             ' Walks back from the last line to the last entry holding "=" plus the
                             ' probe file name and exactly three "=" signs. It ends at -1 when no
                             ' line matches.
-                            Do Until MeasureArray(ii).ToUpper.Contains("=" & Path.GetFileNameWithoutExtension(RessourceDateien(i)).ToUpper) = True And Split(MeasureArray(ii), "=").Length = 4
+                            Do Until ii = -1 OrElse MeasureArray(ii).ToUpper.Contains("=" & Path.GetFileNameWithoutExtension(RessourceDateien(i)).ToUpper) = True And Split(MeasureArray(ii), "=").Length = 4
                                 ii = ii - 1
                                 If ii = -1 Then
                                     Exit Do
@@ -126,10 +126,10 @@ Partial Public Class PCDMIS
                                                     myProbeData.Tips.Add(Left(MeasureArray(CalRowIndex), 15).ToString.TrimEnd)
                                                 End If
                                             End If
-                                            ' The scan resumes after the row just handled. The
-                                            ' index returned is already one past the X/Y/Z row it
-                                            ' matched, and Next then adds one more.
-                                            iii = CalRowIndex + 1
+                                            ' The scan resumes after the row just handled: the
+                                            ' index returned is the X/Y/Z row it matched, and Next
+                                            ' adds one.
+                                            iii = CalRowIndex
                                         Next
 
                                         myResults.Add(myProbeData)
@@ -241,13 +241,13 @@ Partial Public Class PCDMIS
 
                 Loop
 
-                Select Case ai >= Eintraege.Count
+                Select Case (readX And readY And readZ And readXVal And readYval And readZval) = False
                     Case True
                         Return -1
                     Case False
-                        ' The returned ai has been advanced past the matching row. The result is
-                        ' -1 when the end is reached without a match.
-                        Return ai
+                        ' ai has been advanced past the matching row, so the match is ai - 1. The
+                        ' result is -1 when the end is reached without a match.
+                        Return ai - 1
                 End Select
             Next
             Return -1
@@ -381,19 +381,19 @@ Partial Public Class PCDMIS
                                         ' file's calibration is strictly newer, e.g. a stored
                                         ' 08:15 against a file 09:00 on the same day.
                                         If TipDateFromGlobalProbeList.AddHours(TipTimeFromGlobalProbeList.Hour).AddMinutes(TipTimeFromGlobalProbeList.Minute) < DateOk.AddHours(TimeOk.Hour).AddMinutes(TimeOk.Minute) Then
-                                            Dim NewTipForSetting As New TipParameters
+                                            Dim NewTipForSetting As TipParameters = myProbes(ProbeIndex).Tips(TipIndex)
                                             NewTipForSetting.CalDate = ConvertDateTimeToCulture(DateOk.ToString, CultureInfo, "en-US")
                                             NewTipForSetting.CalTime = ConvertDateTimeToCulture(TimeOk.ToString, CultureInfo, "en-US")
                                             NewTipForSetting.ID = myProbes(ProbeIndex).Tips(TipIndex).ID
                                             NewTipForSetting.NickName = myProbes(ProbeIndex).Tips(TipIndex).NickName
                                             ' The replacement tip is appended, so the tip order
-                                            ' changes. Only date, time, ID and nickname carry over
-                                            ' to it.
+                                            ' changes. It is a copy of the stored tip with the
+                                            ' file's date and time.
                                             myProbes(ProbeIndex).Tips.Remove(myProbes(ProbeIndex).Tips(TipIndex))
                                             myProbes(ProbeIndex).Tips.Add(NewTipForSetting)
                                         End If
                                     Else
-                                        Dim NewTipForSetting As New TipParameters
+                                        Dim NewTipForSetting As TipParameters = myProbes(ProbeIndex).Tips(TipIndex)
                                         NewTipForSetting.CalDate = ConvertDateTimeToCulture(DateOk.ToString, CultureInfo, "en-US")
                                         NewTipForSetting.CalTime = ConvertDateTimeToCulture(TimeOk.ToString, CultureInfo, "en-US")
                                         NewTipForSetting.ID = myProbes(ProbeIndex).Tips(TipIndex).ID

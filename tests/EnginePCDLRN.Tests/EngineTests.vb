@@ -210,18 +210,26 @@ Public Class EngineTests
     Public Sub Job09_TimerReadsProbeCalibrationDatesFromResultsFiles()
         Using h As New TestHost(""), r As New TestRegistry(h.Folder & "probes")
             Dim dir As String = Directory.CreateDirectory(h.Folder & "probes").FullName
-            File.WriteAllText(Path.Combine(dir, "PRB1.PRB"), "")
-            File.WriteAllLines(Path.Combine(dir, "PRB1.Results"), {"Probe=PRB1=05/12/2023   cal=10:30:00", "X 1.0 Y 2.0 Z 3.0 D 4.0", "T1A0B0", ""})
+            For Each n As String In {"PRB0", "PRB1", "PRB2"} : File.WriteAllText(Path.Combine(dir, n & ".PRB"), "") : Next
+            File.WriteAllText(Path.Combine(dir, "PRB0.Results"), "")  ' an empty results file spoils no other
+            ' the tip ID starts each X/Y/Z row; two tip rows follow each other, the last row holds one
+            File.WriteAllLines(Path.Combine(dir, "PRB1.Results"), {"Probe=PRB1=05/12/2023   cal=10:30:00", "T1A0B0         X 1.0 Y 2.0 Z 3.0 D 4.0", "T1A90B90       X 1.0 Y 2.0 Z 3.0 D 4.0"})
+            File.WriteAllLines(Path.Combine(dir, "PRB2.Results"), {"Probe=PRB2=05/12/2023   cal=10:30:00", "T1A0B0         X 1.0 Y 2.0 Z 3.0 D 4.0"})
             Dim p As New PCDMIS
+            Dim stored As New PCDMIS.TipParameters With {.ID = "T1A0B0", .CalDate = "01/01/2020", .CalTime = "08:00:00", .Diameter = "4.0", .Offsets = New PCDMIS.Offset With {.X = 1}}
+            p.UpdateProbesCalDataWithDataFromResultFile(h.Folder).Add(New PCDMIS.Probe With {.ID = "PRB2", .Tips = New List(Of PCDMIS.TipParameters) From {stored}})
             p.PCDMISIsRunning(h.Folder, False, False)
             p.ProbeDataFromResultFile.Start()
             Dim until As Date = Now.AddSeconds(20)
-            Do Until p.GetProbesCalDataFromResultFile(h.Folder).Any(Function(c) c.ID = "PRB1") OrElse Now > until : Thread.Sleep(100) : Loop
+            Do Until p.UpdateProbesCalDataWithDataFromResultFile(h.Folder).Any(Function(pr) pr.ID = "PRB2" AndAlso pr.Tips.Any(Function(t) t.CalDate <> "01/01/2020")) OrElse Now > until : Thread.Sleep(100) : Loop
             p.ProbeDataFromResultFile.Stop()
             Dim cal As PCDMIS.CalProbeData = p.GetProbesCalDataFromResultFile(h.Folder).Single(Function(c) c.ID = "PRB1")
-            Assert.Equal({"05/12/2023", "10:30:00", "T1A0B0"}, {cal.Date_, cal.Time_, cal.Tips.Single()})
-            Dim tip As PCDMIS.TipParameters = p.UpdateProbesCalDataWithDataFromResultFile(h.Folder).Single(Function(pr) pr.ID = "PRB1").Tips.Single()
+            Assert.Equal({"05/12/2023", "10:30:00", "T1A0B0,T1A90B90"}, {cal.Date_, cal.Time_, String.Join(",", cal.Tips)})
+            Dim tip As PCDMIS.TipParameters = p.UpdateProbesCalDataWithDataFromResultFile(h.Folder).Single(Function(pr) pr.ID = "PRB1").Tips(0)
             Assert.Equal({"T1A0B0", "05/12/2023"}, {tip.ID, tip.CalDate})
+            tip = p.UpdateProbesCalDataWithDataFromResultFile(h.Folder).Single(Function(pr) pr.ID = "PRB2").Tips.Single()
+            Assert.NotEqual("01/01/2020", tip.CalDate)
+            Assert.Equal({"4.0", "1"}, {tip.Diameter, CStr(tip.Offsets.X)})  ' a newer calibration keeps diameter and offsets
         End Using
     End Sub
 
