@@ -119,7 +119,7 @@ Partial Public Class PCDMIS
                                         ' the file.
                                         For CalDataRowScanner = RowScanner To Fencing.Count - 1
 
-                                            ' ipos2 is the row after a coordinate row. Its first
+                                            ' ipos2 is the coordinate row itself. Its first
                                             ' 15 characters, with trailing white space removed (an
                                             ' empty TrimEnd array trims white space), become the
                                             ' tip name.
@@ -145,8 +145,8 @@ Partial Public Class PCDMIS
                                                         End If
                                                     End If
                                                     ' The For increment follows this, so the next search
-                                                    ' starts at ipos2 + 2.
-                                                    CalDataRowScanner = ipos2 + 1
+                                                    ' starts at ipos2 + 1.
+                                                    CalDataRowScanner = ipos2
                                                 End If
                                             End If
                                         Next
@@ -266,14 +266,13 @@ Partial Public Class PCDMIS
                 End While
 
                 'var nicht belegt, daher wird kein Eintrag hinzugefügt
-                Select Case t >= Eintraege.Count
+                Select Case (X And Y And Z And EX And EY And EZ) = False
                     Case True
                         Return -1
                     Case False
                         ' t has already been advanced past the row that passed all six tests, so
-                        ' the returned index is the row after it. A match on the last row
-                        ' therefore yields -1.
-                        Return t
+                        ' that row is t - 1. A match on the last row counts too.
+                        Return t - 1
                 End Select
             Next
 
@@ -426,7 +425,7 @@ Partial Public Class PCDMIS
                                             ' strictly later file value replaces it.
                                             If (DateInventary.AddHours(TimeInventary.Hour).AddMinutes(TimeInventary.Minute) < DateFromResultfile.AddHours(TimeFromResultfile.Hour).AddMinutes(TimeFromResultfile.Minute)) Then
 
-                                                Dim NewTip As New TipParameters
+                                                Dim NewTip As TipParameters = myProbes.Item(ProbeIndex).Tips.Item(TipIndex)
                                                 NewTip.CalDate = ConvertDateTimeToCulture(DateFromResultfile.ToString, JustCultureName, "en-US")
                                                 NewTip.CalTime = ConvertDateTimeToCulture(TimeFromResultfile.ToString, JustCultureName, "en-US")
                                                 NewTip.ID = myProbes.Item(ProbeIndex).Tips.Item(TipIndex).ID
@@ -440,7 +439,7 @@ Partial Public Class PCDMIS
                                             End If
                                         Else
                                             'HINZUFÜGEN DER NEUEN WERTE :Nicht moeglich da Daten nicht konvertierbar sind
-                                            Dim NewTip As New TipParameters
+                                            Dim NewTip As TipParameters = myProbes.Item(ProbeIndex).Tips.Item(TipIndex)
                                             ' The stored date or time could not be read, so the
                                             ' file values replace them without comparison.
                                             NewTip.CalDate = ConvertDateTimeToCulture(DateFromResultfile.ToString, JustCultureName, "en-US")
