@@ -292,7 +292,7 @@ Partial Public Class PCDMIS
     ''' Stopped first and restarted after the Catch, so a long read never overlaps the next Elapsed
     ''' event, and an error still leaves the timer running.
     ''' </summary>
-    Private Sub ProbeDataFromResultFile_Tick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ProbeDataFromResultFile_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles ProbeDataFromResultFile.Elapsed
 
         Try
 
