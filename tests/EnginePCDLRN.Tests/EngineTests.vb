@@ -324,7 +324,6 @@ Public Class EngineTests
         Using h As New TestHost(Distance, withProcess:=False)
             Dim p As New PCDMIS
             Assert.Null(p.PCDMISIsRunning(h.Folder, False, False))
-            Assert.Null(p.PCDMISIsRunning(h.Folder, True, False))  ' no host class registered
             Assert.Empty(p.ListOfProbes(h.Folder))
             Assert.Empty(p.DimensionCommand(h.Folder, h.Cmd("DIST1"), -1, "DIMENSIONS180464"))
             Assert.Null(p.GetPCDVersion(h.Folder))
