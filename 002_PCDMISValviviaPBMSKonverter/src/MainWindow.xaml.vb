@@ -32,7 +32,7 @@ Public Class MainWindow
         AddHandler lbl_FileName.MouseLeftButtonDown, AddressOf ObjMouseLeftButtonDown
         AddHandler lblVersion.MouseLeftButtonDown, AddressOf ObjMouseLeftButtonDown
         AddHandler lblHxg.MouseLeftButtonDown, AddressOf ObjMouseLeftButtonDown
-        lblVersion.Content = "Version " & (Assembly.GetExecutingAssembly().GetName().Version).ToString
+        lblVersion.Content = "Version " & Assembly.GetExecutingAssembly().GetName().Version.ToString
         lblHxg.Content = ""
         Call GetLangStrings(UILanguage)
     End Sub
@@ -125,7 +125,7 @@ Public Class MainWindow
                             ' Nominals are collected per file. Clearing keeps K0001 and data
                             ' columns from indexing the previous file's list.
                             sK2101.Clear()
-                            Dim convert_result As Boolean = ConvertFile(SelectedPath)
+                            ConvertFile(SelectedPath)
                         End If
                     Next
                     End

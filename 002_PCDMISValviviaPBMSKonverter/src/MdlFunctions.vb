@@ -41,7 +41,7 @@ Module MdlFunctions
                     End If
                 Case ".DFD"
                     If ReadQdasFile(FileToConvert) Then
-                        Dim S1 As Boolean = WriteNewQdasFile(FileToConvert)
+                        WriteNewQdasFile(FileToConvert)
                     End If
                     If ReadQdasFile(System.IO.Path.ChangeExtension(FileToConvert, "dfx")) Then
                         ' Setting .DFX here keeps WriteNewQdasFile's unchanged-file check for .dfd
@@ -76,9 +76,9 @@ Module MdlFunctions
 
                 For i As Integer = 0 To sLines.Count - 1
                     If Not String.IsNullOrEmpty(sLines(i)) Then
-                        Dim bK2101 As Boolean = sLines(i).StartsWith("K")
+                        Dim bKeyField As Boolean = sLines(i).StartsWith("K")
 
-                        Select Case bK2101 = True
+                        Select Case bKeyField
                             Case True
                                 Select Case True
                                     Case sLines(i).StartsWith("K0001")
@@ -145,7 +145,7 @@ Module MdlFunctions
             Dim sFilename As String = System.IO.Path.GetFileName(sFile)
 
             If Not Directory.Exists(sNewPath) Then
-                Dim di As DirectoryInfo = Directory.CreateDirectory(sNewPath)
+                Directory.CreateDirectory(sNewPath)
             End If
 
             Dim sSavePath As String = System.IO.Path.Combine(sNewPath, sFilename)
