@@ -1,4 +1,4 @@
-''' <summary>Job 15: the collected dimensions, comments, trace fields and part data saved as XML and read back.</summary>
+''' <summary>The collected dimensions, comments, trace fields and part data saved as XML and read back.</summary>
 Public Class CollectionsTests
 
     <Fact>

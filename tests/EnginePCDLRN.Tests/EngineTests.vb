@@ -59,7 +59,7 @@ Friend Class TestRegistry
     End Sub
 End Class
 
-''' <summary>The engine's jobs (PCDMIS, PCDSettings) on the host stand-in, one test per job.</summary>
+''' <summary>The engine (PCDMIS, PCDSettings) on the host stand-in.</summary>
 <Collection("Host")>
 Public Class EngineTests
 

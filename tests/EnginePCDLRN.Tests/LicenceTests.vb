@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports System.Windows.Forms
 Imports Engine_PCDLRN.AppLicensing
 
-''' <summary>Jobs 1-7 of the licence code: the check, its dialogs and the licence warning.</summary>
+''' <summary>The licence code: the check, its dialogs and the licence warning.</summary>
 Public Class LicenceTests
 
     Private Shared Function AppInfo(Optional licFile As String = "Missing.lic") As License.MSGBoxComments_ApplicationInformations
