@@ -162,8 +162,7 @@ Public Class Command
     End Property
 
     Private Function Field(type As ENUM_FIELD_TYPES, index As Integer, ex As String) As FieldData
-        Dim wanted As ENUM_FIELD_TYPES = type
-        Return Data.Fields.FirstOrDefault(Function(f) f.Index = index AndAlso If(f.Ex, "") = If(ex, "") AndAlso ProgramFile.ParseEnum(Of ENUM_FIELD_TYPES)(f.TypeName) = wanted)
+        Return Data.Fields.FirstOrDefault(Function(f) f.Index = index AndAlso If(f.Ex, "") = If(ex, "") AndAlso ProgramFile.ParseEnum(Of ENUM_FIELD_TYPES)(f.TypeName) = type)
     End Function
 
     ''' <summary>A field's value: a number when its text is one, else the text; Nothing when missing.</summary>
@@ -216,8 +215,7 @@ Public Class Command
 
     ''' <summary>How many entries (index 1 and up) the command holds of a field type.</summary>
     Public Function GetDataTypeCount(type As ENUM_FIELD_TYPES) As Integer
-        Dim wanted As ENUM_FIELD_TYPES = type
-        Return Data.Fields.Where(Function(f) f.Index >= 1 AndAlso If(f.Ex, "") = "" AndAlso ProgramFile.ParseEnum(Of ENUM_FIELD_TYPES)(f.TypeName) = wanted).Count
+        Return Data.Fields.Where(Function(f) f.Index >= 1 AndAlso If(f.Ex, "") = "" AndAlso ProgramFile.ParseEnum(Of ENUM_FIELD_TYPES)(f.TypeName) = type).Count
     End Function
 
     ''' <summary>Writes a field's text into the program in memory, adding the field when it is missing.</summary>
