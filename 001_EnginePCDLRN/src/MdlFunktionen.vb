@@ -4,7 +4,6 @@ Imports System.Globalization
 ''' <summary>
 ''' Shared helpers of the engine and the licence dialogs: debug and log files, process checks,
 ''' file search, date conversion and the host's version, language folder and licence strings.
-''' Written from their callers.
 ''' </summary>
 Module MdlFunktionen
 
