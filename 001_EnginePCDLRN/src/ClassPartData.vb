@@ -136,8 +136,7 @@ End Class
             RC = obj
         Catch ex As Exception
             If fs IsNot Nothing Then fs.Dispose()
-            Dim NewC As New CollectionPartData
-            XmlDeserializePartData = NewC
+            XmlDeserializePartData = New CollectionPartData
             Exit Function
         End Try
         XmlDeserializePartData = RC

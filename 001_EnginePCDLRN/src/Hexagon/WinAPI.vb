@@ -54,8 +54,7 @@ Public Class WinAPI
                         Dim Res = SendMessage(hWnd, WM_GETTEXT, nChar, ss)
                         ' WM_GETTEXT returns the copied length; zero leaves untitled windows out.
                         If Res > 0 Then
-                            Dim s As String = ss.ToString
-                            list.Add(hWnd, s)
+                            list.Add(hWnd, ss.ToString)
                         End If
                     End If
                 End If
