@@ -76,8 +76,8 @@ Public Class PCDSettings
                 ' One part means the category has no backslash, e.g. "CURRENT_USER", so the value
                 ' is asked from the running application. "HKEY_CURRENT_USER\Software\" splits into
                 ' 3 parts and goes to the registry.
-                Dim PCDKeyNotFound = Split(SettingCategory, "\").Length
-                Select Case PCDKeyNotFound
+                Dim CategoryPartCount = Split(SettingCategory, "\").Length
+                Select Case CategoryPartCount
                     Case 1
                         IsPCDOpen = APPOpen(FolderAlleUserSettings, "PCDLRN")
                         If IsPCDOpen = GetData Then

@@ -128,7 +128,7 @@ Public Class CustomRadioButton
         ' The pen starts in the checked colour so the ring matches the dot. The unchecked outline
         ' branch recolours it before drawing.
         Using outterPen As New Pen(innerColor, 1.6F)
-            Using innerPen As New SolidBrush(innerColor)
+            Using innerBrush As New SolidBrush(innerColor)
                 Using foreBrush As New SolidBrush(textColor)
                     ' The whole surface is cleared first because everything visible is drawn here.
                     g.Clear(BackColor)
@@ -137,7 +137,7 @@ Public Class CustomRadioButton
                         'Outter
                         g.DrawEllipse(outterPen, outterBox)
                         'Inner
-                        g.FillEllipse(innerPen, innerBox)
+                        g.FillEllipse(innerBrush, innerBox)
                     Else
                         ' The solid style fills the circle in the unchecked colour instead of
                         ' outlining it.
