@@ -8,7 +8,6 @@ Module Mdl_StrictOff  '>>> function IsBoolean(value as string) as Boolean
 
     '>>> IsBoolean()
     Public Function IsBoolean(ByVal value As String) As Boolean
-        Dim condition As Boolean = True
 
         Try
 
@@ -20,9 +19,9 @@ Module Mdl_StrictOff  '>>> function IsBoolean(value as string) as Boolean
                     Dim dummyBool As Boolean = CBool(value)
                     Return True
 
-                Case condition
+                Case True
 
-                    Dim numberValue As String = value.ToString
+                    Dim numberValue As String = value
 
                     Select Case numberValue
 
