@@ -1,7 +1,4 @@
 Imports System.Runtime.CompilerServices
-Imports Engine_PCDLRN.Polyline
-Imports Engine_PCDLRN.Plane
-Imports Engine_PCDLRN.Cylinder
 Imports PCDLRN
 Imports System.Math
 

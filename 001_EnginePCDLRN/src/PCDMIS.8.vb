@@ -1,4 +1,3 @@
-Imports Engine
 Imports System.Threading
 Imports Microsoft.Win32
 Imports System.IO
