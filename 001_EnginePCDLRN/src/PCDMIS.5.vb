@@ -597,7 +597,7 @@ Partial Public Class PCDMIS
             ' for some GDT symbols), one line per feature, and the summary axes. Each record gets
             ' its own dimension number.
             If Cmmd.Type = OBTYPE.FEATURE_CONTROL_FRAME Then
-                Dim decideDatum As New FcfState With {.TruePosition = False}
+                Dim frameState As New FcfState With {.TruePosition = False}
 
                 ' FCFParameters is a class field. It is refreshed here for every frame before the
                 ' loop bounds below are read from it.
@@ -611,8 +611,8 @@ Partial Public Class PCDMIS
                         ' LINE1_MEAS value converts to True produce a record, so a reading of
                         ' exactly zero is skipped.
                         For u = 1 To FCFParameters.AnzahlDerAusgegebenenElemente * 2
-                            Dim POQ As Boolean = Cmmd(ENUM_FIELD_TYPES.LINE1_MEAS, u)
-                            If POQ Then
+                            Dim hasMeasurement As Boolean = Cmmd(ENUM_FIELD_TYPES.LINE1_MEAS, u)
+                            If hasMeasurement Then
                                 iCounter += 1
                                 iDimensionCounter += 1
                                 Dim dimcaliper As New ClassDimension
@@ -703,7 +703,7 @@ Partial Public Class PCDMIS
                 End Select
 
                 ' Every feature line gets the type chosen from the GDT symbol at index 1. A
-                ' TRUE_DIAM_LOCATION result is remembered in decideDatum for the whole frame.
+                ' TRUE_DIAM_LOCATION result is remembered in frameState for the whole frame.
                 For z = 1 To FCFParameters.AnzahlDerAusgegebenenElemente
                     iCounter += 1
                     iDimensionCounter += 1
@@ -712,7 +712,7 @@ Partial Public Class PCDMIS
                         .DimensionAxisCounter = 1
                         .DimensionType = FctSelectFCFType(Cmmd.GetToggleValue(ENUM_FIELD_TYPES.GDT_SYMBOL, 1), FolderAlleUserSettings)
 
-                        If .DimensionType = "TRUE_DIAM_LOCATION" Then decideDatum.TruePosition = True
+                        If .DimensionType = "TRUE_DIAM_LOCATION" Then frameState.TruePosition = True
 
                         .ID = Cmmd.DisplayID
                         .Feat1 = Cmmd.GetText(ENUM_FIELD_TYPES.LINE2_FEATNAME, z)
@@ -767,7 +767,7 @@ Partial Public Class PCDMIS
                 Next
                 '-----Dimension080504.5---------------------
                 '-----Dimension080504.5---------------------
-                Dim n = String.Empty
+                Dim lastSummaryFeat = String.Empty
                 ' Summary axes follow the feature lines and reuse the frame's display ID.
                 For w = 1 To FCFParameters.AnzahlDerAusgegebenenAchsen.Zusammen
                     iCounter += 1
@@ -775,15 +775,15 @@ Partial Public Class PCDMIS
                     Dim dimdatumachse As New ClassDimension
                     With dimdatumachse
                         .ID = Cmmd.DisplayID
-                        Dim eins = Cmmd.GetText(ENUM_FIELD_TYPES.SUMMARY_FEAT, w).ToString.Trim
+                        Dim summaryFeat = Cmmd.GetText(ENUM_FIELD_TYPES.SUMMARY_FEAT, w).Trim
                         ' A blank summary feature name inherits the last non-blank one. Example:
                         ' "CIR1", "", "" gives CIR1 on all three lines. Blank lines before the
                         ' first name get an empty string.
-                        If eins = "" Then
-                            .Feat1 = n
+                        If summaryFeat = "" Then
+                            .Feat1 = lastSummaryFeat
                         Else
                             .Feat1 = Cmmd.GetText(ENUM_FIELD_TYPES.SUMMARY_FEAT, w)
-                            n = .Feat1
+                            lastSummaryFeat = .Feat1
                         End If
 
                         .Feat2 = ""
@@ -840,7 +840,7 @@ Partial Public Class PCDMIS
                 Next
                 ' This runs after all three passes, so the true position decision reaches every
                 ' record of the frame, size lines included.
-                DimensionList.ForEach(AddressOf decideDatum.SetTruePosition)
+                DimensionList.ForEach(AddressOf frameState.SetTruePosition)
                 Return DimensionList
                 '-----Dimension080504.5---------------------
             End If
