@@ -90,7 +90,6 @@ Partial Public Class PCDMIS
             ' member.
             With FCF
                 Dim FT As String = ""
-                Dim AnzDBezuege As Integer
                 Dim SumAxis As String
                 Dim Para As String
                 Dim i As Integer
