@@ -66,7 +66,7 @@ Optional CommandIndex As Integer = -1
                         ' pass.
                         Dim datCounter As Integer
                         datCounter += 1
-                        Dim df = GetDFExten(Cmmd, datCounter)
+                        GetDFExten(Cmmd, datCounter)
                         Dim iX As Integer
                         With dim1
                             .ID = Cmmd.DisplayID
@@ -106,7 +106,7 @@ Optional CommandIndex As Integer = -1
                                 .DimensionAxisCounter = 1
                             End With
                             datCounter += 1
-                            df = GetDFExten(Cmmd, datCounter)
+                            GetDFExten(Cmmd, datCounter)
                             With dim1
                                 .ID = Cmmd.DisplayID
                                 currentDimensionID = .ID
@@ -415,7 +415,6 @@ Optional CommandIndex As Integer = -1
     ''' 0.0 and is recorded in dimensionError instead of being raised.
     ''' </summary>
     Private Function CheckDouble(curDimId As String, curProp As String, sVal As String) As Double
-        Dim mName = New StackTrace().GetFrame(0).GetMethod().Name
         Try
             Dim newDoubleVal As Double = 0
             If Double.TryParse(sVal, newDoubleVal) Then
@@ -424,7 +423,7 @@ Optional CommandIndex As Integer = -1
                 ' UBound gives the last index of the split array, so multi-line text is read by
                 ' its last line. For example, "0.010" & vbLf & "0.025 " gives 0.025. An empty or
                 ' blank last line gives 0.0.
-                Dim lastItemInTable As String = sVal.Split(vbLf)(UBound(sVal.ToString().Split(vbLf), 1)).Trim(" ")
+                Dim lastItemInTable As String = sVal.Split(vbLf)(UBound(sVal.Split(vbLf), 1)).Trim(" ")
                 Return If(String.IsNullOrEmpty(lastItemInTable), 0.0, Double.Parse(lastItemInTable))
             End If
         Catch ex As System.Exception
