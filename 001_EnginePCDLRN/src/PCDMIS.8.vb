@@ -85,9 +85,6 @@ Partial Public Class PCDMIS
                                 End If
                             Loop
                             If ii <> -1 Then
-                                Dim ReadString As String = MeasureArray(ii).ToUpper
-                                Dim SearchString As String = "=" & Path.GetFileNameWithoutExtension(RessourceDateien(i)).ToUpper
-                                Dim NecessaryInformations As Array = Split(Split(ReadString, SearchString)(1), "=")
                                 myProbeData = New CalProbeData
                                 ' The probe ID is the upper-cased result file name without its
                                 ' extension.
@@ -97,8 +94,8 @@ Partial Public Class PCDMIS
                                     '******************************************
                                     '                Date
                                     '******************************************
-                                    If Split(Split_(2), "   ").Length > 1 Then myProbeData.Date_ = Split(Split_(2), "   ")(0).ToString.Trim
-                                    If Split_(3) <> String.Empty Then myProbeData.Time_ = Split_(3).ToString.Trim
+                                    If Split(Split_(2), "   ").Length > 1 Then myProbeData.Date_ = Split(Split_(2), "   ")(0).Trim
+                                    If Split_(3) <> String.Empty Then myProbeData.Time_ = Split_(3).Trim
                                     If IsNothing(myProbeData.Time_) = False And IsNothing(myProbeData.Date_) = False Then
                                         ' Tips are collected only when both date and time were
                                         ' found.
@@ -113,16 +110,15 @@ Partial Public Class PCDMIS
                                             If iii > MeasureArray.Count Then Continue For
 
                                             If MeasureArray(CalRowIndex) <> String.Empty Then
-                                                Dim tNumber As Integer = myProbeData.Tips.Count
-                                                If tNumber <> 0 Then
+                                                If myProbeData.Tips.Count <> 0 Then
                                                     ' Only consecutive duplicates are skipped. A tip ID
                                                     ' is the first 15 characters of the row with
                                                     ' trailing blanks removed.
-                                                    If myProbeData.Tips(myProbeData.Tips.Count - 1) <> Left(MeasureArray(CalRowIndex), 15).ToString.TrimEnd Then
-                                                        myProbeData.Tips.Add(Left(MeasureArray(CalRowIndex), 15).ToString.TrimEnd)
+                                                    If myProbeData.Tips(myProbeData.Tips.Count - 1) <> Left(MeasureArray(CalRowIndex), 15).TrimEnd Then
+                                                        myProbeData.Tips.Add(Left(MeasureArray(CalRowIndex), 15).TrimEnd)
                                                     End If
                                                 Else
-                                                    myProbeData.Tips.Add(Left(MeasureArray(CalRowIndex), 15).ToString.TrimEnd)
+                                                    myProbeData.Tips.Add(Left(MeasureArray(CalRowIndex), 15).TrimEnd)
                                                 End If
                                             End If
                                             ' The scan resumes after the row just handled: the
@@ -351,29 +347,29 @@ Partial Public Class PCDMIS
                         ' Probes missing from the list are skipped here. GetProbeCalibrationData
                         ' adds them on the next tick.
                         If ProbeIndex <> -1 Then
-                            Dim CultureInfo As String = Globalization.CultureInfo.CurrentCulture.Name
+                            Dim CultureName As String = Globalization.CultureInfo.CurrentCulture.Name
 
                             For iii = 0 To ProbeData.Tips.Count - 1
                                 Dim TipIndex As Integer = IndexTip(FolderAlleUserSettings, ProbeIndex, ProbeData.Tips(iii), myProbes)
 
                                 If TipIndex <> -1 Then
-                                    Dim DateTangentForBetterPerformance As Boolean = True
+                                    Dim StoredDateConvertible As Boolean = True
                                     Try
                                         ' The flag stays True even when IsDate fails. Only an
                                         ' exception thrown by the conversion reaches the
                                         ' unconditional overwrite below.
-                                        If IsDate(ConvertDateTimeToCulture(myProbes(ProbeIndex).Tips(TipIndex).CalDate, "en-US", CultureInfo)) And IsDate(ConvertDateTimeToCulture(myProbes(ProbeIndex).Tips(TipIndex).CalTime, "en-US", CultureInfo)) Then
-                                            DateTangentForBetterPerformance = True
+                                        If IsDate(ConvertDateTimeToCulture(myProbes(ProbeIndex).Tips(TipIndex).CalDate, "en-US", CultureName)) And IsDate(ConvertDateTimeToCulture(myProbes(ProbeIndex).Tips(TipIndex).CalTime, "en-US", CultureName)) Then
+                                            StoredDateConvertible = True
                                         End If
                                     Catch exs As Exception
-                                        DateTangentForBetterPerformance = False
+                                        StoredDateConvertible = False
                                     End Try
 
-                                    If DateTangentForBetterPerformance = True Then
+                                    If StoredDateConvertible = True Then
                                         'Datum des Probes aus der globalen Liste, oder aus ProbeDataFile
-                                        Dim TipDateFromGlobalProbeList As Date = ConvertDateTimeToCulture(myProbes(ProbeIndex).Tips(TipIndex).CalDate, "en-US", CultureInfo)
+                                        Dim TipDateFromGlobalProbeList As Date = ConvertDateTimeToCulture(myProbes(ProbeIndex).Tips(TipIndex).CalDate, "en-US", CultureName)
                                         'Zeit des Probes aus der globalen Liste, oder aus ProbeDataFile
-                                        Dim TipTimeFromGlobalProbeList As Date = ConvertDateTimeToCulture(myProbes(ProbeIndex).Tips(TipIndex).CalTime, "en-US", CultureInfo)
+                                        Dim TipTimeFromGlobalProbeList As Date = ConvertDateTimeToCulture(myProbes(ProbeIndex).Tips(TipIndex).CalTime, "en-US", CultureName)
 
                                         ' Compares date plus hours and minutes only, so seconds
                                         ' are ignored. The list entry is replaced only when the
@@ -381,8 +377,8 @@ Partial Public Class PCDMIS
                                         ' 08:15 against a file 09:00 on the same day.
                                         If TipDateFromGlobalProbeList.AddHours(TipTimeFromGlobalProbeList.Hour).AddMinutes(TipTimeFromGlobalProbeList.Minute) < DateOk.AddHours(TimeOk.Hour).AddMinutes(TimeOk.Minute) Then
                                             Dim NewTipForSetting As TipParameters = myProbes(ProbeIndex).Tips(TipIndex)
-                                            NewTipForSetting.CalDate = ConvertDateTimeToCulture(DateOk.ToString, CultureInfo, "en-US")
-                                            NewTipForSetting.CalTime = ConvertDateTimeToCulture(TimeOk.ToString, CultureInfo, "en-US")
+                                            NewTipForSetting.CalDate = ConvertDateTimeToCulture(DateOk.ToString, CultureName, "en-US")
+                                            NewTipForSetting.CalTime = ConvertDateTimeToCulture(TimeOk.ToString, CultureName, "en-US")
                                             NewTipForSetting.ID = myProbes(ProbeIndex).Tips(TipIndex).ID
                                             NewTipForSetting.NickName = myProbes(ProbeIndex).Tips(TipIndex).NickName
                                             ' The replacement tip is appended, so the tip order
@@ -393,8 +389,8 @@ Partial Public Class PCDMIS
                                         End If
                                     Else
                                         Dim NewTipForSetting As TipParameters = myProbes(ProbeIndex).Tips(TipIndex)
-                                        NewTipForSetting.CalDate = ConvertDateTimeToCulture(DateOk.ToString, CultureInfo, "en-US")
-                                        NewTipForSetting.CalTime = ConvertDateTimeToCulture(TimeOk.ToString, CultureInfo, "en-US")
+                                        NewTipForSetting.CalDate = ConvertDateTimeToCulture(DateOk.ToString, CultureName, "en-US")
+                                        NewTipForSetting.CalTime = ConvertDateTimeToCulture(TimeOk.ToString, CultureName, "en-US")
                                         NewTipForSetting.ID = myProbes(ProbeIndex).Tips(TipIndex).ID
                                         NewTipForSetting.NickName = myProbes(ProbeIndex).Tips(TipIndex).NickName
                                         myProbes(ProbeIndex).Tips.Remove(myProbes(ProbeIndex).Tips(TipIndex))
@@ -404,8 +400,8 @@ Partial Public Class PCDMIS
                                     ' A tip not yet known for this probe is appended with the
                                     ' file's date and time only.
                                     Dim NewTipForSetting As New TipParameters
-                                    NewTipForSetting.CalDate = ConvertDateTimeToCulture(DateOk.ToString, CultureInfo, "en-US")
-                                    NewTipForSetting.CalTime = ConvertDateTimeToCulture(TimeOk.ToString, CultureInfo, "en-US")
+                                    NewTipForSetting.CalDate = ConvertDateTimeToCulture(DateOk.ToString, CultureName, "en-US")
+                                    NewTipForSetting.CalTime = ConvertDateTimeToCulture(TimeOk.ToString, CultureName, "en-US")
                                     NewTipForSetting.ID = ProbeData.Tips(iii)
                                     myProbes(ProbeIndex).Tips.Add(NewTipForSetting)
                                 End If
@@ -429,7 +425,7 @@ Partial Public Class PCDMIS
     Private Function IndexProbe(ByVal FolderAlleUserSettings As String, ByVal ProbeID As String, ByVal FromProbes As List(Of Probe)) As Integer
         Try
             For i = 0 To FromProbes.Count - 1
-                If FromProbes(i).ID.ToString.ToUpper = ProbeID.ToUpper Then
+                If FromProbes(i).ID.ToUpper = ProbeID.ToUpper Then
                     Return i
                 End If
             Next
@@ -447,7 +443,7 @@ Partial Public Class PCDMIS
     Private Function IndexTip(ByVal FolderAlleUserSettings As String, ByVal ProbeIndex As Integer, ByVal TipID As String, ByVal FromProbes As List(Of Probe)) As Integer
         Try
             For i = 0 To FromProbes(ProbeIndex).Tips.Count - 1
-                If FromProbes(ProbeIndex).Tips(i).ID.ToString.ToUpper = TipID.ToUpper Then
+                If FromProbes(ProbeIndex).Tips(i).ID.ToUpper = TipID.ToUpper Then
                     Return i
                 End If
             Next
