@@ -504,15 +504,14 @@ Partial Public Class PCDMIS
                                     End Select
                             End Select
 
-                            Dim RetVal As String = ""
                             PCD.Cmds = PCD.Part.Commands
                             PCD.Cmd = PCD.Cmds.Add(PCDLRN.OBTYPE.ASSIGNMENT, True)
                             PCD.Cmd.Marked = True
-                            RetVal = PCD.Cmd.PutText(ListOfNotExistsingVariables(CurNotExistsingVariable), PCDLRN.ENUM_FIELD_TYPES.DEST_EXPR, 0)
+                            PCD.Cmd.PutText(ListOfNotExistsingVariables(CurNotExistsingVariable), PCDLRN.ENUM_FIELD_TYPES.DEST_EXPR, 0)
                             ' Chr(34) & Chr(34) is the two-character text "" (two double quotes).
                             ' Each inserted variable therefore starts out assigned an empty string
                             ' in the part program.
-                            RetVal = PCD.Cmd.SetExpression(Chr(34) & Chr(34), PCDLRN.ENUM_FIELD_TYPES.SRC_EXPR, 0)
+                            PCD.Cmd.SetExpression(Chr(34) & Chr(34), PCDLRN.ENUM_FIELD_TYPES.SRC_EXPR, 0)
                             PCD.Cmd.ReDraw()
                         Next
 
@@ -538,21 +537,21 @@ Partial Public Class PCDMIS
     Private Function CreateListOfNotExistingVariables(ByVal ListOfVariablesID As List(Of String)) As List(Of String)
         Try
             Dim ListOfNotExistsingVariables As New List(Of String)
-            Dim ListOfExistingVariableIDs As Boolean
+            Dim VariableFound As Boolean
             Dim CountOfListOfVariableID As Integer = ListOfVariablesID.Count - 1
             For CurrVar = 0 To CountOfListOfVariableID
-                ListOfExistingVariableIDs = False
+                VariableFound = False
                 Dim CountOfListOfExistingVariables As Integer = ListOfExistingVariables.Count - 1
                 For CurExVariable = 0 To CountOfListOfExistingVariables
                     ' A requested ID counts as found when any scanned assignment has exactly that
                     ' name.
                     If ListOfVariablesID.Item(CurrVar) = ListOfExistingVariables.Item(CurExVariable).Name Then
-                        ListOfExistingVariableIDs = True
+                        VariableFound = True
                     End If
                 Next
                 ' Each requested entry is tested on its own, so a missing ID listed twice is
                 ' reported twice.
-                If ListOfExistingVariableIDs = False Then ListOfNotExistsingVariables.Add(ListOfVariablesID.Item(CurrVar))
+                If VariableFound = False Then ListOfNotExistsingVariables.Add(ListOfVariablesID.Item(CurrVar))
             Next
             Return ListOfNotExistsingVariables
         Catch ex As Exception
