@@ -1,7 +1,9 @@
 Imports PCDLRN
 
 ''' <summary>
-''' Members of the PCDMIS class that its other parts call, written from those callers.
+''' Helper members of the PCDMIS class: the true-position state of a feature control frame, axis
+''' letters and dimension types of dimension records, the counts of a geometric tolerance command
+''' and the string check for dimension errors.
 ''' </summary>
 Partial Public Class PCDMIS
 
@@ -58,7 +60,7 @@ Partial Public Class PCDMIS
     ''' command (the twin of FCFParameterLesen). Stores the result in Geo and returns it.
     ''' </summary>
     Private Function GeoParamLesen(ByVal Cmmd As Command) As GeoStructur
-        Dim CallerName As String = New System.Diagnostics.StackTrace().GetFrame(0).GetMethod.Name
+        Dim FunctionName As String = New System.Diagnostics.StackTrace().GetFrame(0).GetMethod.Name
         Try
             With Geo
                 .AnzahlAusgegebenenElemente = GeoCount(Function(n) Cmmd.GetTextEx(ENUM_FIELD_TYPES.REF_ID, n, "SEG=1"))
@@ -70,7 +72,7 @@ Partial Public Class PCDMIS
                 Return Geo
             End With
         Catch ex As Exception
-            If MSGBoxComments_ApplicationInformations_LanguageStrings.DebugMode Then WriteLogFile(String.Format("{0}: Error reading GEO Parameter", CallerName))
+            If MSGBoxComments_ApplicationInformations_LanguageStrings.DebugMode Then WriteLogFile(String.Format("{0}: Error reading GEO Parameter", FunctionName))
             Return Nothing
         End Try
     End Function
