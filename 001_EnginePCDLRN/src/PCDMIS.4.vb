@@ -10,40 +10,40 @@ Partial Public Class PCDMIS
     Private Function GetDataFrom_ISO_SIZE_COMMAND(ByRef Cmmd As Command, SizeType As Integer, Optional CommandIndex As Integer = -1) As TolValues
         Dim returnWert As TolValues = Nothing
         ' The name of the current method, used only to prefix the log entry.
-        Dim ReturnType As String = New Diagnostics.StackTrace().GetFrame(0).GetMethod().Name
+        Dim FunctionName As String = New Diagnostics.StackTrace().GetFrame(0).GetMethod().Name
         Try
             returnWert = New TolValues
             Dim ToleranceCode As String
             Select Case SizeType
                 Case 1049
-                    Dim PosNeg As String = String.Empty
-                    Dim PosPos As String = String.Empty
-                    Dim ss As String = Cmmd.GetToggleValue(ENUM_FIELD_TYPES.UPPER_MODIFIER, 1)
-                    Dim st As String = Cmmd.GetToggleValue(ENUM_FIELD_TYPES.UPPER_MODIFIER, 2)
-                    Dim s2 = Cmmd.GetToggleString(ENUM_FIELD_TYPES.UPPER_MODIFIER, 1).Split("|")
+                    Dim AddTolMinus As String = String.Empty
+                    Dim AddTolPlus As String = String.Empty
+                    Dim LTOL_Modifier As String = Cmmd.GetToggleValue(ENUM_FIELD_TYPES.UPPER_MODIFIER, 1)
+                    Dim UTOL_Modifier As String = Cmmd.GetToggleValue(ENUM_FIELD_TYPES.UPPER_MODIFIER, 2)
+                    Dim vToggles = Cmmd.GetToggleString(ENUM_FIELD_TYPES.UPPER_MODIFIER, 1).Split("|")
                     ' A non-numeric toggle value means free text is read directly. "0" takes the
                     ' first entry of the pipe-separated toggle list, and n takes entry n, counted
                     ' from 1.
-                    If Not IsNumeric(ss) Then
-                        PosNeg = Cmmd.GetText(ENUM_FIELD_TYPES.UPPER_MODIFIER, 1)
+                    If Not IsNumeric(LTOL_Modifier) Then
+                        AddTolMinus = Cmmd.GetText(ENUM_FIELD_TYPES.UPPER_MODIFIER, 1)
                     Else
-                        If IsNumeric(ss) = True Then
-                            If ss = "0" Then 'Text direkt übernehmen
-                                PosNeg = Cmmd.GetToggleString(ENUM_FIELD_TYPES.UPPER_MODIFIER, 1).Split("|")(0)
+                        If IsNumeric(LTOL_Modifier) = True Then
+                            If LTOL_Modifier = "0" Then 'Text direkt übernehmen
+                                AddTolMinus = Cmmd.GetToggleString(ENUM_FIELD_TYPES.UPPER_MODIFIER, 1).Split("|")(0)
                             Else
-                                PosNeg = Cmmd.GetToggleString(ENUM_FIELD_TYPES.UPPER_MODIFIER, 1).Split("|")(CInt(Val(ss)) - 1)
+                                AddTolMinus = Cmmd.GetToggleString(ENUM_FIELD_TYPES.UPPER_MODIFIER, 1).Split("|")(CInt(Val(LTOL_Modifier)) - 1)
                             End If
                         End If
                     End If
 
-                    If Not IsNumeric(st) Then
-                        PosPos = Cmmd.GetText(ENUM_FIELD_TYPES.UPPER_MODIFIER, 2)
+                    If Not IsNumeric(UTOL_Modifier) Then
+                        AddTolPlus = Cmmd.GetText(ENUM_FIELD_TYPES.UPPER_MODIFIER, 2)
                     Else
-                        If IsNumeric(st) = True Then
-                            If st = "0" Then 'Text direkt übernehmen
-                                PosPos = Cmmd.GetToggleString(ENUM_FIELD_TYPES.UPPER_MODIFIER, 2).Split("|")(0)
+                        If IsNumeric(UTOL_Modifier) = True Then
+                            If UTOL_Modifier = "0" Then 'Text direkt übernehmen
+                                AddTolPlus = Cmmd.GetToggleString(ENUM_FIELD_TYPES.UPPER_MODIFIER, 2).Split("|")(0)
                             Else
-                                PosPos = Cmmd.GetToggleString(ENUM_FIELD_TYPES.UPPER_MODIFIER, 2).Split("|")(CInt(Val(st)) - 1)
+                                AddTolPlus = Cmmd.GetToggleString(ENUM_FIELD_TYPES.UPPER_MODIFIER, 2).Split("|")(CInt(Val(UTOL_Modifier)) - 1)
                             End If
                         End If
                     End If
@@ -51,59 +51,59 @@ Partial Public Class PCDMIS
                     ' its default.
                     returnWert.AxisLetter = "M"
                 Case 1050
-                    Dim NegNeg As String = String.Empty
-                    Dim NegPos As String = String.Empty
-                    Dim sc As String = Cmmd.GetToggleValue(ENUM_FIELD_TYPES.LOWER_MODIFIER, 1)
-                    Dim sd As String = Cmmd.GetToggleValue(ENUM_FIELD_TYPES.LOWER_MODIFIER, 2)
-                    If Not IsNumeric(sc) Then
-                        NegNeg = Cmmd.GetText(ENUM_FIELD_TYPES.LOWER_MODIFIER, 1)
+                    Dim AddTolMinus As String = String.Empty
+                    Dim AddTolPlus As String = String.Empty
+                    Dim LTOL_Modifier As String = Cmmd.GetToggleValue(ENUM_FIELD_TYPES.LOWER_MODIFIER, 1)
+                    Dim UTOL_Modifier As String = Cmmd.GetToggleValue(ENUM_FIELD_TYPES.LOWER_MODIFIER, 2)
+                    If Not IsNumeric(LTOL_Modifier) Then
+                        AddTolMinus = Cmmd.GetText(ENUM_FIELD_TYPES.LOWER_MODIFIER, 1)
                     Else
-                        If IsNumeric(sc) = True Then
-                            If sc = "0" Then 'Text direkt übernehmen
-                                NegNeg = Cmmd.GetToggleString(ENUM_FIELD_TYPES.LOWER_MODIFIER, 1).Split("|")(0)
+                        If IsNumeric(LTOL_Modifier) = True Then
+                            If LTOL_Modifier = "0" Then 'Text direkt übernehmen
+                                AddTolMinus = Cmmd.GetToggleString(ENUM_FIELD_TYPES.LOWER_MODIFIER, 1).Split("|")(0)
                             Else
-                                NegNeg = Cmmd.GetToggleString(ENUM_FIELD_TYPES.LOWER_MODIFIER, 1).Split("|")(CInt(Val(sc)) - 1)
+                                AddTolMinus = Cmmd.GetToggleString(ENUM_FIELD_TYPES.LOWER_MODIFIER, 1).Split("|")(CInt(Val(LTOL_Modifier)) - 1)
                             End If
                         End If
                     End If
 
-                    If Not IsNumeric(sd) Then
-                        NegPos = Cmmd.GetText(ENUM_FIELD_TYPES.LOWER_MODIFIER, 2)
+                    If Not IsNumeric(UTOL_Modifier) Then
+                        AddTolPlus = Cmmd.GetText(ENUM_FIELD_TYPES.LOWER_MODIFIER, 2)
                     Else
-                        If IsNumeric(sd) = True Then
-                            If sd = "0" Then 'Text direkt übernehmen
-                                NegPos = Cmmd.GetToggleString(ENUM_FIELD_TYPES.LOWER_MODIFIER, 2).Split("|")(0)
+                        If IsNumeric(UTOL_Modifier) = True Then
+                            If UTOL_Modifier = "0" Then 'Text direkt übernehmen
+                                AddTolPlus = Cmmd.GetToggleString(ENUM_FIELD_TYPES.LOWER_MODIFIER, 2).Split("|")(0)
                             Else
-                                NegPos = Cmmd.GetToggleString(ENUM_FIELD_TYPES.LOWER_MODIFIER, 2).Split("|")(CInt(Val(sd)) - 1)
+                                AddTolPlus = Cmmd.GetToggleString(ENUM_FIELD_TYPES.LOWER_MODIFIER, 2).Split("|")(CInt(Val(UTOL_Modifier)) - 1)
                             End If
                         End If
                     End If
                     returnWert.AxisLetter = "M"
                 Case 340
-                    Dim PosPosPos As String = String.Empty
-                    Dim PosPosNeg As String = String.Empty
-                    Dim se As String = Cmmd.GetToggleValue(ENUM_FIELD_TYPES.LOWER_MODIFIER, 1)
-                    Dim sf As String = Cmmd.GetToggleValue(ENUM_FIELD_TYPES.LOWER_MODIFIER, 2)
-                    If Not IsNumeric(se) Then
-                        PosPosPos = Cmmd.GetText(ENUM_FIELD_TYPES.LOWER_MODIFIER, 1)
+                    Dim AddTolMinus As String = String.Empty
+                    Dim AddTolPlus As String = String.Empty
+                    Dim LTOL_Modifier As String = Cmmd.GetToggleValue(ENUM_FIELD_TYPES.LOWER_MODIFIER, 1)
+                    Dim UTOL_Modifier As String = Cmmd.GetToggleValue(ENUM_FIELD_TYPES.LOWER_MODIFIER, 2)
+                    If Not IsNumeric(LTOL_Modifier) Then
+                        AddTolMinus = Cmmd.GetText(ENUM_FIELD_TYPES.LOWER_MODIFIER, 1)
                     Else
-                        If IsNumeric(se) = True Then
-                            If se = "0" Then 'Text direkt übernehmen
-                                PosPosPos = Cmmd.GetToggleString(ENUM_FIELD_TYPES.LOWER_MODIFIER, 1).Split("|")(0)
+                        If IsNumeric(LTOL_Modifier) = True Then
+                            If LTOL_Modifier = "0" Then 'Text direkt übernehmen
+                                AddTolMinus = Cmmd.GetToggleString(ENUM_FIELD_TYPES.LOWER_MODIFIER, 1).Split("|")(0)
                             Else
-                                PosPosPos = Cmmd.GetToggleString(ENUM_FIELD_TYPES.LOWER_MODIFIER, 1).Split("|")(CInt(Val(se)) - 1)
+                                AddTolMinus = Cmmd.GetToggleString(ENUM_FIELD_TYPES.LOWER_MODIFIER, 1).Split("|")(CInt(Val(LTOL_Modifier)) - 1)
                             End If
                         End If
                     End If
 
-                    If Not IsNumeric(sf) Then
-                        PosPosNeg = Cmmd.GetText(ENUM_FIELD_TYPES.LOWER_MODIFIER, 2)
+                    If Not IsNumeric(UTOL_Modifier) Then
+                        AddTolPlus = Cmmd.GetText(ENUM_FIELD_TYPES.LOWER_MODIFIER, 2)
                     Else
-                        If IsNumeric(sf) = True Then
-                            If sf = "0" Then 'Text direkt übernehmen
-                                PosPosNeg = Cmmd.GetToggleString(ENUM_FIELD_TYPES.LOWER_MODIFIER, 2).Split("|")(0)
+                        If IsNumeric(UTOL_Modifier) = True Then
+                            If UTOL_Modifier = "0" Then 'Text direkt übernehmen
+                                AddTolPlus = Cmmd.GetToggleString(ENUM_FIELD_TYPES.LOWER_MODIFIER, 2).Split("|")(0)
                             Else
-                                PosPosNeg = Cmmd.GetToggleString(ENUM_FIELD_TYPES.LOWER_MODIFIER, 2).Split("|")(CInt(Val(sf)) - 1)
+                                AddTolPlus = Cmmd.GetToggleString(ENUM_FIELD_TYPES.LOWER_MODIFIER, 2).Split("|")(CInt(Val(UTOL_Modifier)) - 1)
                             End If
                         End If
                     End If
@@ -148,7 +148,7 @@ Partial Public Class PCDMIS
             End If
             Return returnWert
         Catch ex As Exception
-            If MSGBoxComments_ApplicationInformations_LanguageStrings.DebugMode Then WriteLogFile($"{ReturnType}: Error reading ISO Size command data")
+            If MSGBoxComments_ApplicationInformations_LanguageStrings.DebugMode Then WriteLogFile($"{FunctionName}: Error reading ISO Size command data")
             DebugdateiSchreibenUndSchliessen(ex.StackTrace, "", True)
         End Try
 
@@ -170,13 +170,13 @@ Partial Public Class PCDMIS
             ' digit such as "H7a", makes CInt throw, and the function returns Nothing.
             FitPara.Index = CInt(Strings.Right(ToleranceCode, ToleranceCode.Length - FitPara.TK.Length))
 
-            Dim f As String = Path.GetDirectoryName([Assembly].GetExecutingAssembly.Location) + "\"
-            If Strings.Right(f, 1) <> "\" Then f += "\"
+            Dim LibFile As String = Path.GetDirectoryName([Assembly].GetExecutingAssembly.Location) + "\"
+            If Strings.Right(LibFile, 1) <> "\" Then LibFile += "\"
 
             ' The file name uses the lowercased letters, so "H" and "h" read the same table and
             ' differ only in the sign handling below. A missing file also gives zero tolerances.
-            If System.IO.File.Exists($"{f}{FitPara.TK.ToLower}.tol") Then
-                Dim ISOFile() As String = File.ReadAllLines($"{f}{FitPara.TK.ToLower}.tol")
+            If System.IO.File.Exists($"{LibFile}{FitPara.TK.ToLower}.tol") Then
+                Dim ISOFile() As String = File.ReadAllLines($"{LibFile}{FitPara.TK.ToLower}.tol")
                 Dim j As Integer = 0
                 Dim Line As String
                 ' The first two lines of the table are headers and are skipped. A file shorter
@@ -293,7 +293,7 @@ Partial Public Class PCDMIS
         If routine Is Nothing Then Throw New ArgumentNullException("routine")
         If commands Is Nothing Then Throw New ArgumentNullException("commands")
 
-        Dim accesscache As PCD_ = mdlVariablen.PCD
+        Dim SavedPCD As PCD_ = mdlVariablen.PCD
 
         Try
             mdlVariablen.PCD.App = application
@@ -304,7 +304,7 @@ Partial Public Class PCDMIS
         Finally
             ' Runs even when ReadDimensionCommand throws, so the saved value is always written
             ' back to mdlVariablen.PCD.
-            mdlVariablen.PCD = accesscache
+            mdlVariablen.PCD = SavedPCD
 
         End Try
     End Function
