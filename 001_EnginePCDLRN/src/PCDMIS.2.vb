@@ -87,12 +87,12 @@ Partial Public Class PCDMIS
 
                     Case 2
 
-                        Dim m_dimcode_original As String = Cmmd.GetText(ENUM_FIELD_TYPES.UPPER_TOLERANCE, iCounter)
-                        Dim m_dimcode_original_lowertol As String = Cmmd.GetText(ENUM_FIELD_TYPES.LOWER_TOLERANCE, iCounter)
+                        Dim m_UpperTolText As String = Cmmd.GetText(ENUM_FIELD_TYPES.UPPER_TOLERANCE, iCounter)
+                        Dim m_LowerTolText As String = Cmmd.GetText(ENUM_FIELD_TYPES.LOWER_TOLERANCE, iCounter)
                         ' Blank text gives 0, but non-blank text that is not a number makes CDbl
                         ' throw. The whole record then falls back to the empty ClassDimension.
-                        .UTol = If(String.IsNullOrWhiteSpace(m_dimcode_original), 0.0R, CDbl(m_dimcode_original))
-                        .LTol = If(String.IsNullOrWhiteSpace(m_dimcode_original_lowertol), 0.0R, CDbl(m_dimcode_original_lowertol))
+                        .UTol = If(String.IsNullOrWhiteSpace(m_UpperTolText), 0.0R, CDbl(m_UpperTolText))
+                        .LTol = If(String.IsNullOrWhiteSpace(m_LowerTolText), 0.0R, CDbl(m_LowerTolText))
                         .Symbol = String.Format("⌕ {0} {1}", .Nominal, .ToleranceCode)
 
                     Case 3
