@@ -379,14 +379,14 @@ Partial Public Class PCDMIS
                 Case Is = "TRACEFIELD180464"
                     Select Case Cmmd.IsTraceField
                         Case True
-                            Dim TraceFieldString As New ClassTracefield
+                            Dim Result As New ClassTracefield
                             Dim pTraceField As TRACEFIELD = Cmmd.TraceFieldCommand
-                            TraceFieldString.Name = pTraceField.Name
-                            TraceFieldString.Value = pTraceField.Value
+                            Result.Name = pTraceField.Name
+                            Result.Value = pTraceField.Value
                             ' The number is one past the class's dimension counter, which this
                             ' method does not change.
-                            TraceFieldString.DimensionNumber = iDimensionCounter + 1
-                            Return TraceFieldString
+                            Result.DimensionNumber = iDimensionCounter + 1
+                            Return Result
                     End Select
             End Select
         Catch ex As Exception
@@ -403,21 +403,21 @@ Partial Public Class PCDMIS
                 Case Is = "COMMENT180464"
                     Select Case Cmmd.IsComment
                         Case True
-                            Dim CommentString As New ClassComment
+                            Dim Result As New ClassComment
                             Dim pComment As COMMENT = Cmmd.CommentCommand
                             Select Case pComment.CommentType
                                 Case ENUM_PCD_COMMENT_TYPES.PCD_COMMENT_REPORT
-                                    CommentString.Typ = "Report"
+                                    Result.Typ = "Report"
                                 Case ENUM_PCD_COMMENT_TYPES.PCD_COMMENT_DOCUMENTATION
-                                    CommentString.Typ = "Documentation"
+                                    Result.Typ = "Documentation"
                                 Case ENUM_PCD_COMMENT_TYPES.PCD_COMMENT_INPUT
-                                    CommentString.Typ = "Input"
+                                    Result.Typ = "Input"
                                 Case ENUM_PCD_COMMENT_TYPES.PCD_COMMENT_OPER
-                                    CommentString.Typ = "Oper"
+                                    Result.Typ = "Oper"
                                 Case ENUM_PCD_COMMENT_TYPES.PCD_COMMENT_READOUT
-                                    CommentString.Typ = "Readout"
+                                    Result.Typ = "Readout"
                                 Case ENUM_PCD_COMMENT_TYPES.PCD_COMMENT_YESNO
-                                    CommentString.Typ = "YesNo"
+                                    Result.Typ = "YesNo"
                             End Select
                             Dim CommentList As New List(Of String)
                             Dim iCounterCommentLine As Integer = 0
@@ -434,10 +434,10 @@ Partial Public Class PCDMIS
                                 End Select
                             Loop
                             ' A comment type not listed above keeps the enum member name.
-                            If CommentString.Typ Is Nothing Then CommentString.Typ = pComment.CommentType.ToString
-                            CommentString.Zeilen = CommentList
-                            CommentString.DimensionNumber = iDimensionCounter + 1
-                            CommentCommand = CommentString
+                            If Result.Typ Is Nothing Then Result.Typ = pComment.CommentType.ToString
+                            Result.Zeilen = CommentList
+                            Result.DimensionNumber = iDimensionCounter + 1
+                            CommentCommand = Result
                             Exit Function
                     End Select
             End Select
