@@ -21,7 +21,6 @@ Partial Public Class PCDMIS
             ' is running it throws, and the Catch block turns that into False.
             mdlVariablen.PCD.App = GetObject(, "PCDLRN.Application")
             Dim TolValues As New TolValues
-            Dim NewToleranzValue As String = Nothing
             mdlVariablen.PCD.Part = mdlVariablen.PCD.App.ActivePartProgram
             ' Nothing is changed unless a part program is open and AccessCode matches this
             ' exact string. The default "-1" never matches, so every caller has to pass it.
@@ -74,8 +73,8 @@ Partial Public Class PCDMIS
 
                                             ' Upper is written before lower, both at field index
                                             ' 0.
-                                            NewToleranzValue = mdlVariablen.PCD.Cmd.PutText(TolUpper, ENUM_FIELD_TYPES.UPPER_TOLERANCE, 0)
-                                            NewToleranzValue = mdlVariablen.PCD.Cmd.PutText(TolLower, ENUM_FIELD_TYPES.LOWER_TOLERANCE, 0)
+                                            mdlVariablen.PCD.Cmd.PutText(TolUpper, ENUM_FIELD_TYPES.UPPER_TOLERANCE, 0)
+                                            mdlVariablen.PCD.Cmd.PutText(TolLower, ENUM_FIELD_TYPES.LOWER_TOLERANCE, 0)
                                             Return True
                                         End If
                                         ' GetDataFrom_ASME_SIZE_COMMAND sets AxisLetter to
@@ -90,8 +89,8 @@ Partial Public Class PCDMIS
                                                 TolLower = (CDbl(TolLower) * -1).ToString
                                             End If
 
-                                            NewToleranzValue = mdlVariablen.PCD.Cmd.PutText(TolUpper, ENUM_FIELD_TYPES.UPPER_TOLERANCE, 0)
-                                            NewToleranzValue = mdlVariablen.PCD.Cmd.PutText(TolLower, ENUM_FIELD_TYPES.LOWER_TOLERANCE, 0)
+                                            mdlVariablen.PCD.Cmd.PutText(TolUpper, ENUM_FIELD_TYPES.UPPER_TOLERANCE, 0)
+                                            mdlVariablen.PCD.Cmd.PutText(TolLower, ENUM_FIELD_TYPES.LOWER_TOLERANCE, 0)
                                             Return True
                                         End If
                                     Case 1050 'For "Local size" type
@@ -120,8 +119,8 @@ Partial Public Class PCDMIS
                                                     TolLower = (CDbl(TolLower) * -1).ToString
                                                 End If
 
-                                                NewToleranzValue = mdlVariablen.PCD.Cmd.PutText(TolUpper, ENUM_FIELD_TYPES.F_PLUS_TOL, 0)
-                                                NewToleranzValue = mdlVariablen.PCD.Cmd.PutText(TolLower, ENUM_FIELD_TYPES.F_MINUS_TOL, 0)
+                                                mdlVariablen.PCD.Cmd.PutText(TolUpper, ENUM_FIELD_TYPES.F_PLUS_TOL, 0)
+                                                mdlVariablen.PCD.Cmd.PutText(TolLower, ENUM_FIELD_TYPES.F_MINUS_TOL, 0)
                                                 Return True
 
                                         End Select
@@ -145,8 +144,8 @@ Partial Public Class PCDMIS
                                                     TolLower = (CDbl(TolLower) * -1).ToString
                                                 End If
 
-                                                NewToleranzValue = mdlVariablen.PCD.Cmd.PutText(TolUpper, ENUM_FIELD_TYPES.F_PLUS_TOL, 0)
-                                                NewToleranzValue = mdlVariablen.PCD.Cmd.PutText(TolLower, ENUM_FIELD_TYPES.F_MINUS_TOL, 0)
+                                                mdlVariablen.PCD.Cmd.PutText(TolUpper, ENUM_FIELD_TYPES.F_PLUS_TOL, 0)
+                                                mdlVariablen.PCD.Cmd.PutText(TolLower, ENUM_FIELD_TYPES.F_MINUS_TOL, 0)
                                                 Return True
                                         End Select
 
@@ -168,8 +167,8 @@ Partial Public Class PCDMIS
                                             TolLower = (CDbl(TolLower) * -1).ToString
                                         End If
 
-                                        NewToleranzValue = mdlVariablen.PCD.Cmd.PutText(TolUpper, ENUM_FIELD_TYPES.F_PLUS_TOL, 0)
-                                        NewToleranzValue = mdlVariablen.PCD.Cmd.PutText(TolLower, ENUM_FIELD_TYPES.F_MINUS_TOL, 0)
+                                        mdlVariablen.PCD.Cmd.PutText(TolUpper, ENUM_FIELD_TYPES.F_PLUS_TOL, 0)
+                                        mdlVariablen.PCD.Cmd.PutText(TolLower, ENUM_FIELD_TYPES.F_MINUS_TOL, 0)
                                         Return True
                                     End If
                                 End If
@@ -238,8 +237,8 @@ Partial Public Class PCDMIS
                                                     TolLower = (CDbl(TolLower) * -1).ToString
                                                 End If
 
-                                                NewToleranzValue = mdlVariablen.PCD.Cmd.PutText(TolUpper, ENUM_FIELD_TYPES.F_PLUS_TOL, I)
-                                                NewToleranzValue = mdlVariablen.PCD.Cmd.PutText(TolLower, ENUM_FIELD_TYPES.F_MINUS_TOL, I)
+                                                mdlVariablen.PCD.Cmd.PutText(TolUpper, ENUM_FIELD_TYPES.F_PLUS_TOL, I)
+                                                mdlVariablen.PCD.Cmd.PutText(TolLower, ENUM_FIELD_TYPES.F_MINUS_TOL, I)
                                                 Return True
                                         End Select
                                     End If
@@ -272,8 +271,8 @@ Partial Public Class PCDMIS
 
                                                     ' Axis rows are written through the AXIS_ fields at
                                                     ' index I, not the F_ fields used for element rows.
-                                                    NewToleranzValue = mdlVariablen.PCD.Cmd.PutText(TolUpper, ENUM_FIELD_TYPES.AXIS_PLUS_TOL, I)
-                                                    NewToleranzValue = mdlVariablen.PCD.Cmd.PutText(TolLower, ENUM_FIELD_TYPES.AXIS_MINUS_TOL, I)
+                                                    mdlVariablen.PCD.Cmd.PutText(TolUpper, ENUM_FIELD_TYPES.AXIS_PLUS_TOL, I)
+                                                    mdlVariablen.PCD.Cmd.PutText(TolLower, ENUM_FIELD_TYPES.AXIS_MINUS_TOL, I)
 
                                             End Select
                                             Return True
@@ -296,7 +295,7 @@ Partial Public Class PCDMIS
 
                                     Select Case TolValues.AxisLetter
                                         Case "M"
-                                            NewToleranzValue = mdlVariablen.PCD.Cmd.PutText(DimensionParameter.Tolerance.Upper, ENUM_FIELD_TYPES.LINE2_TOL, 0)
+                                            mdlVariablen.PCD.Cmd.PutText(DimensionParameter.Tolerance.Upper, ENUM_FIELD_TYPES.LINE2_TOL, 0)
                                     End Select
                                     Return True
 
@@ -330,7 +329,6 @@ Partial Public Class PCDMIS
         Dim strProcedureName As String = New StackTrace().GetFrame(0).GetMethod().Name
         Try
             Dim TolValues As New TolValues
-            Dim NewToleranzValue As String = Nothing
             If mdlVariablen.PCD.Cmd.IsDimension And mdlVariablen.PCD.Cmd.Type <> OBTYPE.DATDEF_COMMAND Then
                 mdlVariablen.PCD.DimCmd = mdlVariablen.PCD.Cmd.DimensionCommand
                 ' The sign conversion runs before any axis is compared. A non-numeric lower
@@ -356,8 +354,8 @@ Partial Public Class PCDMIS
                                 TolValues.AxisLetter = TolValues.AxisLetter
 
                                 If TolValues.AxisLetter = DimensionParameter.AxisLetter Or DimensionParameter.AxisLetter = String.Empty Then
-                                    NewToleranzValue = mdlVariablen.PCD.Cmd.PutText(TolUpper, ENUM_FIELD_TYPES.UPPER_TOLERANCE, 0)
-                                    NewToleranzValue = mdlVariablen.PCD.Cmd.PutText(TolLower, ENUM_FIELD_TYPES.LOWER_TOLERANCE, 0)
+                                    mdlVariablen.PCD.Cmd.PutText(TolUpper, ENUM_FIELD_TYPES.UPPER_TOLERANCE, 0)
+                                    mdlVariablen.PCD.Cmd.PutText(TolLower, ENUM_FIELD_TYPES.LOWER_TOLERANCE, 0)
                                     Return True
                                 End If
                             Case 3 'For "Local size" type
@@ -370,8 +368,8 @@ Partial Public Class PCDMIS
                                 TolValues.AxisLetter = TolValues.AxisLetter
 
                                 If TolValues.AxisLetter = DimensionParameter.AxisLetter Or DimensionParameter.AxisLetter = String.Empty Then
-                                    NewToleranzValue = mdlVariablen.PCD.Cmd.PutText(TolUpper, ENUM_FIELD_TYPES.UPPER_TOLERANCE, 0)
-                                    NewToleranzValue = mdlVariablen.PCD.Cmd.PutText(TolLower, ENUM_FIELD_TYPES.LOWER_TOLERANCE, 0)
+                                    mdlVariablen.PCD.Cmd.PutText(TolUpper, ENUM_FIELD_TYPES.UPPER_TOLERANCE, 0)
+                                    mdlVariablen.PCD.Cmd.PutText(TolLower, ENUM_FIELD_TYPES.LOWER_TOLERANCE, 0)
                                     Return True
                                 End If
                         End Select
@@ -386,8 +384,8 @@ Partial Public Class PCDMIS
                         TolValues.Minus = TolValues.Minus
                         TolValues.AxisLetter = TolValues.AxisLetter
                         If TolValues.AxisLetter = DimensionParameter.AxisLetter Or DimensionParameter.AxisLetter = String.Empty Then
-                            NewToleranzValue = mdlVariablen.PCD.Cmd.PutText(TolUpper, ENUM_FIELD_TYPES.UPPER_TOLERANCE, 0)
-                            NewToleranzValue = mdlVariablen.PCD.Cmd.PutText(TolLower, ENUM_FIELD_TYPES.LOWER_TOLERANCE, 0)
+                            mdlVariablen.PCD.Cmd.PutText(TolUpper, ENUM_FIELD_TYPES.UPPER_TOLERANCE, 0)
+                            mdlVariablen.PCD.Cmd.PutText(TolLower, ENUM_FIELD_TYPES.LOWER_TOLERANCE, 0)
                             Return True
                         End If
                     Case Else
@@ -405,8 +403,8 @@ Partial Public Class PCDMIS
                                     ' constructed-feature branch in ChangeTolerances does not
                                     ' write.
                                     Case "X", "Y", "Z", "PR", "D", "R", "T", "L", "H"
-                                        NewToleranzValue = mdlVariablen.PCD.Cmd.PutText(TolUpper, ENUM_FIELD_TYPES.F_PLUS_TOL, 0)
-                                        NewToleranzValue = mdlVariablen.PCD.Cmd.PutText(TolLower, ENUM_FIELD_TYPES.F_MINUS_TOL, 0)
+                                        mdlVariablen.PCD.Cmd.PutText(TolUpper, ENUM_FIELD_TYPES.F_PLUS_TOL, 0)
+                                        mdlVariablen.PCD.Cmd.PutText(TolLower, ENUM_FIELD_TYPES.F_MINUS_TOL, 0)
                                         Return True
                                 End Select
                             End If
@@ -422,8 +420,8 @@ Partial Public Class PCDMIS
                                 Select Case TolValues.AxisLetter
                                     Case "DF", "TP"
 
-                                        NewToleranzValue = mdlVariablen.PCD.Cmd.PutText(TolUpper, ENUM_FIELD_TYPES.F_PLUS_TOL, 0)
-                                        NewToleranzValue = mdlVariablen.PCD.Cmd.PutText(TolLower, ENUM_FIELD_TYPES.F_MINUS_TOL, 0)
+                                        mdlVariablen.PCD.Cmd.PutText(TolUpper, ENUM_FIELD_TYPES.F_PLUS_TOL, 0)
+                                        mdlVariablen.PCD.Cmd.PutText(TolLower, ENUM_FIELD_TYPES.F_MINUS_TOL, 0)
                                         Return True
                                 End Select
 
@@ -439,8 +437,8 @@ Partial Public Class PCDMIS
 
                             If TolValues.AxisLetter = DimensionParameter.AxisLetter Or DimensionParameter.AxisLetter = String.Empty Then
 
-                                NewToleranzValue = mdlVariablen.PCD.Cmd.PutText(TolUpper, ENUM_FIELD_TYPES.F_PLUS_TOL, 0)
-                                NewToleranzValue = mdlVariablen.PCD.Cmd.PutText(TolLower, ENUM_FIELD_TYPES.F_MINUS_TOL, 0)
+                                mdlVariablen.PCD.Cmd.PutText(TolUpper, ENUM_FIELD_TYPES.F_PLUS_TOL, 0)
+                                mdlVariablen.PCD.Cmd.PutText(TolLower, ENUM_FIELD_TYPES.F_MINUS_TOL, 0)
                                 Return True
                             End If
                         End If
