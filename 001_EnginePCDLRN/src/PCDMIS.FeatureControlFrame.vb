@@ -13,7 +13,7 @@ Partial Public Class PCDMIS
     ''' <param name="RefIdIndex">Index of the reference ID to retrieve</param>
     ''' <returns>The normalized reference feature ID or empty string on error</returns>
     Private Function GetRefFeatID(ByRef PcdCmd As Command, RefIdIndex As Integer) As String
-        Dim CallerName As String = New System.Diagnostics.StackTrace().GetFrame(0).GetMethod.Name
+        Dim FunctionName As String = New System.Diagnostics.StackTrace().GetFrame(0).GetMethod.Name
         Try
             If PcdCmd Is Nothing Then Exit Try
             Select Case CInt(PcdCmd.Type)
@@ -34,7 +34,7 @@ Partial Public Class PCDMIS
                     Return PcdCmd.DimensionCommand.GetReferencedFeature(RefIdIndex).DisplayID
             End Select
         Catch ex As Exception
-            If MSGBoxComments_ApplicationInformations_LanguageStrings.DebugMode Then WriteLogFile(String.Format("{0}: Error reading Feature ID", CallerName))
+            If MSGBoxComments_ApplicationInformations_LanguageStrings.DebugMode Then WriteLogFile(String.Format("{0}: Error reading Feature ID", FunctionName))
             Return ""
         End Try
         ' Reached through Exit Try on a null command or a missing target reference.
@@ -50,7 +50,7 @@ Partial Public Class PCDMIS
     ''' <param name="indSeg">Segment index in the MODE=DIM measurement sequence</param>
     ''' <returns>The extracted feature ID or empty string on error</returns>
     Private Function GetFeatID(ByRef PcdCmd As Command, ByVal indFeat As Integer, ByVal indSeg As Integer) As String
-        Dim CallerName As String = New System.Diagnostics.StackTrace().GetFrame(0).GetMethod.Name
+        Dim FunctionName As String = New System.Diagnostics.StackTrace().GetFrame(0).GetMethod.Name
         Try
             Dim sFeatIdComplete As String
             sFeatIdComplete = PcdCmd.GetTextEx(ENUM_FIELD_TYPES.REPORT_LABEL_ID, indFeat, "SEG=" & indSeg)
@@ -62,7 +62,7 @@ Partial Public Class PCDMIS
             ' No such line makes FirstOrDefault return Nothing, which becomes "".
             Return If(ColumnText, "")
         Catch ex As Exception
-            If MSGBoxComments_ApplicationInformations_LanguageStrings.DebugMode Then WriteLogFile(String.Format("{0}: Error reading Feature ID", CallerName))
+            If MSGBoxComments_ApplicationInformations_LanguageStrings.DebugMode Then WriteLogFile(String.Format("{0}: Error reading Feature ID", FunctionName))
         End Try
         Return ""
     End Function
@@ -83,7 +83,7 @@ Partial Public Class PCDMIS
     ''' <param name="PCD_Cmd">The PCD dimension command containing FCF data</param>
     ''' <returns>The parsed FCFStructur with all FCF values</returns>
     Private Function FCFParameterLesen(ByVal PCD_Cmd As Command) As FCFStructur
-        Dim CallerName As String = New System.Diagnostics.StackTrace().GetFrame(0).GetMethod.Name
+        Dim FunctionName As String = New System.Diagnostics.StackTrace().GetFrame(0).GetMethod.Name
         Try
 
             ' Writes into the FCF member and returns it, so results from a call stay in the
@@ -223,7 +223,7 @@ weiter:
                 Return FCF
             End With
         Catch ex As Exception
-            If MSGBoxComments_ApplicationInformations_LanguageStrings.DebugMode Then WriteLogFile(String.Format("{0}: Error reading FCF Parameter", CallerName))
+            If MSGBoxComments_ApplicationInformations_LanguageStrings.DebugMode Then WriteLogFile(String.Format("{0}: Error reading FCF Parameter", FunctionName))
             ' On any error the result is Nothing, and a log line is written only in debug mode.
             Return Nothing
         End Try
