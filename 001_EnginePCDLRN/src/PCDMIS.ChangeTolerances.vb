@@ -348,11 +348,6 @@ Partial Public Class PCDMIS
                                 ' the values for 1050 are compared.
                                 TolValues = GetDataFrom_ISO_SIZE_COMMAND(mdlVariablen.PCD.Cmd, 1050)
 
-                                TolValues.Nominal = TolValues.Nominal
-                                TolValues.Plus = TolValues.Plus
-                                TolValues.Minus = TolValues.Minus
-                                TolValues.AxisLetter = TolValues.AxisLetter
-
                                 If TolValues.AxisLetter = DimensionParameter.AxisLetter Or DimensionParameter.AxisLetter = String.Empty Then
                                     mdlVariablen.PCD.Cmd.PutText(TolUpper, ENUM_FIELD_TYPES.UPPER_TOLERANCE, 0)
                                     mdlVariablen.PCD.Cmd.PutText(TolLower, ENUM_FIELD_TYPES.LOWER_TOLERANCE, 0)
@@ -361,11 +356,6 @@ Partial Public Class PCDMIS
                             Case 3 'For "Local size" type
                                 ' The selector 340 is used for the "Local size" mode.
                                 TolValues = GetDataFrom_ISO_SIZE_COMMAND(mdlVariablen.PCD.Cmd, 340)
-
-                                TolValues.Nominal = TolValues.Nominal
-                                TolValues.Plus = TolValues.Plus
-                                TolValues.Minus = TolValues.Minus
-                                TolValues.AxisLetter = TolValues.AxisLetter
 
                                 If TolValues.AxisLetter = DimensionParameter.AxisLetter Or DimensionParameter.AxisLetter = String.Empty Then
                                     mdlVariablen.PCD.Cmd.PutText(TolUpper, ENUM_FIELD_TYPES.UPPER_TOLERANCE, 0)
@@ -379,10 +369,6 @@ Partial Public Class PCDMIS
                         ' (AxisLetter "LOCAL") replaces it.
                         If TolValues.AxisLetter <> DimensionParameter.AxisLetter Then TolValues = GetDataFrom_ASME_SIZE_COMMAND(mdlVariablen.PCD.Cmd, 1050)
 
-                        TolValues.Nominal = TolValues.Nominal
-                        TolValues.Plus = TolValues.Plus
-                        TolValues.Minus = TolValues.Minus
-                        TolValues.AxisLetter = TolValues.AxisLetter
                         If TolValues.AxisLetter = DimensionParameter.AxisLetter Or DimensionParameter.AxisLetter = String.Empty Then
                             mdlVariablen.PCD.Cmd.PutText(TolUpper, ENUM_FIELD_TYPES.UPPER_TOLERANCE, 0)
                             mdlVariablen.PCD.Cmd.PutText(TolLower, ENUM_FIELD_TYPES.LOWER_TOLERANCE, 0)
@@ -464,7 +450,6 @@ Partial Public Class PCDMIS
     ''' 1050 gives "LOCAL", and any other value leaves it unset.
     ''' </summary>
     Private Function GetDataFrom_ASME_SIZE_COMMAND(ByRef Cmmd As PCDLRN.Command, ByVal SizeType As Integer, Optional ByVal CommandIndex As Integer = -1) As TolValues
-        Dim IsNum As Boolean = True
         Dim strProcedureName As String = New StackTrace().GetFrame(0).GetMethod().Name
         Try
             Dim TolValues As New TolValues
@@ -482,8 +467,7 @@ Partial Public Class PCDMIS
             Select Case IsNumeric(Cmmd.GetText(ENUM_FIELD_TYPES.UPPER_TOLERANCE, 0))
                 Case False
                     TolValues.Plus = 0
-                ' IsNum is always True, so this case takes every numeric text.
-                Case IsNum
+                Case True
                     TolValues.Plus = Cmmd(ENUM_FIELD_TYPES.UPPER_TOLERANCE, 0)
             End Select
 
