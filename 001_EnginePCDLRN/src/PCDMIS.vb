@@ -140,7 +140,6 @@ Partial Public Class PCDMIS
     End Function
 
     Public Function PCDMISIsRunning(FolderAlleUserSettings As String, StartPCDMISProcessIfDoesntExists As Boolean, PCDLRNVisible As Boolean, Optional PCDMISVersionForStart As String = Nothing) As PCDLRN.Application
-        Dim DebugMode As Boolean = True
         ' Frame 0 is this method, so log lines carry its name.
         Dim Methode As String = (New StackTrace).GetFrame(0).GetMethod.Name
         ' The probe data timer (ProbeDataFromResultFile) works in the caller's settings folder.
@@ -148,7 +147,7 @@ Partial Public Class PCDMIS
         Try
             ' APPOpen returning True means a PCDLRN process exists, so the code attaches instead
             ' of creating one.
-            If APPOpen(FolderAlleUserSettings, "PCDLRN") = DebugMode Then
+            If APPOpen(FolderAlleUserSettings, "PCDLRN") = True Then
                 Try
                     Select Case PCDMISVersionForStart
                         Case Nothing
@@ -181,7 +180,7 @@ Partial Public Class PCDMIS
                 Select Case StartPCDMISProcessIfDoesntExists
                     Case False
                         Return Nothing
-                    Case DebugMode
+                    Case True
                         Select Case PCDMISVersionForStart
                             Case Nothing
                                 ' Without a version the unversioned class is created. The empty
