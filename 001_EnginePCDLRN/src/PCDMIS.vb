@@ -206,8 +206,7 @@ Partial Public Class PCDMIS
 
     Public Function PCDLRNApplicationExtentionForRegistrie(FolderAlleUserSettings As String, PCDMISVersionString As String) As String
         Try
-            Dim DemoMode As Boolean = True
-            Select Case DemoMode
+            Select Case True
                 ' Select Case True runs the first Case whose condition holds, so "." wins over
                 ' "R", and the second Case leaves "MR" strings to the third. In VB, "-" binds
                 ' tighter than "&", so the subtraction happens before concatenation. For example,

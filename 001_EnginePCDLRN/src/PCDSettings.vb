@@ -43,9 +43,6 @@ Public Class PCDSettings
     ''' ----------------------------------------------------------------------------------------------------------
     Public Function GetPcdmisSetting(ByVal FolderAlleUserSettings As String, ByVal SettingCategory As String, ByVal SectionName As String, ByVal EntryName As String, ByRef DeterminedValue As String) As Boolean
 
-        ' Used only as the constant True in the comparisons below.
-        Dim GetData As Boolean = True
-
         Try
             Dim settingExists As Boolean = False
 
@@ -80,7 +77,7 @@ Public Class PCDSettings
                 Select Case CategoryPartCount
                     Case 1
                         IsPCDOpen = APPOpen(FolderAlleUserSettings, "PCDLRN")
-                        If IsPCDOpen = GetData Then
+                        If IsPCDOpen = True Then
                             PCD.App = GetObject("", "PCDLRN.Application")
                             ' "No key" marks a missing value, so a stored value of exactly "No
                             ' key" is reported as not found.
@@ -96,14 +93,13 @@ Public Class PCDSettings
                 ' GetValue returns Nothing when the key itself is absent, which is a miss as well.
                 If strWert = "No key" Or IsNothing(strWert) Then
                     ' On a miss the caller's value stays as it was, so it works as the default.
-                    DeterminedValue = DeterminedValue
                     Return False
                 Else
                     DeterminedValue = strWert
                     Return True
                 End If
             Else
-                If settingExists = GetData Then
+                If settingExists = True Then
                     Return True
                 End If
             End If
