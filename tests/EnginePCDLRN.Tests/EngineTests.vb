@@ -72,7 +72,7 @@ Public Class EngineTests
         "<Field Type=""F_PLUS_TOL"" Value=""0.2"" /><Field Type=""F_MINUS_TOL"" Value=""0.1"" /></Command>"
 
     <Fact>
-    Public Sub Job01_AttachesToTheRunningHostAndNamesItsProgId()
+    Public Sub AttachesToTheRunningHostAndNamesItsProgId()
         Using h As New TestHost("")
             Assert.Same(h.App, New PCDMIS().PCDMISIsRunning(h.Folder, False, False))
         End Using
@@ -81,7 +81,7 @@ Public Class EngineTests
     End Sub
 
     <Fact>
-    Public Sub Job01_StartsTheHostOfARegisteredVersionAndEndsItOnQuit()
+    Public Sub StartsTheHostOfARegisteredVersionAndEndsItOnQuit()
         Dim folder As String = Path.GetTempPath()
         Dim p As New PCDMIS
         Assert.Null(p.PCDMISIsRunning(folder, True, False, "2020 R2"))  ' version not registered
@@ -104,7 +104,7 @@ Public Class EngineTests
     End Sub
 
     <Fact>
-    Public Sub Job02_VersionLanguageFileLicenceIdAndClsid()
+    Public Sub VersionLanguageFileLicenceIdAndClsid()
         Using h As New TestHost(""), r As New TestRegistry
             Dim p As New PCDMIS
             Assert.Equal("2019 R1", p.GetPCDVersion(h.Folder))
@@ -118,7 +118,7 @@ Public Class EngineTests
     End Sub
 
     <Fact>
-    Public Sub Job03_ListsProbesAndTips()
+    Public Sub ListsProbesAndTips()
         Using h As New TestHost("<Probe Name=""PRB1""><Tip ID=""T1A0B0"" Date=""12/01/2025"" Diam=""2"" MeasDiam=""1.996"" PrbRdv=""0.002"" Z=""-50"" /><Tip ID=""T1A90B0"" /></Probe><Probe Name=""EMPTY"" />")
             Dim probes As List(Of PCDMIS.Probe) = New PCDMIS().ListOfProbes(h.Folder)
             Assert.Equal("PRB1", probes.Single().ID)  ' a probe without tips is left out
@@ -130,7 +130,7 @@ Public Class EngineTests
     End Sub
 
     <Fact>
-    Public Sub Job04_FeatureNominalAndActualPointAndVector()
+    Public Sub FeatureNominalAndActualPointAndVector()
         Using h As New TestHost(Feature)
             Dim v As PCDMIS.FeatureValues = New PCDMIS().GetFeatureValues(h.Folder, h.Cmd("CIR1"))
             Assert.Equal({1.0, 2.0, 3.0, 1.1, 1.0}, {v.TX, v.TY, v.TZ, v.X, v.TK})
@@ -138,7 +138,7 @@ Public Class EngineTests
     End Sub
 
     <Fact>
-    Public Sub Job05_TraceFieldAndCommentOnlyWithTheirAccessCodes()
+    Public Sub TraceFieldAndCommentOnlyWithTheirAccessCodes()
         Using h As New TestHost("<Command Type=""MOVE"" ID=""TF1""><TraceField Name=""Operator"" Value=""Max"" /></Command>" &
                                 "<Command Type=""MOVE"" ID=""C1""><Comment Type=""PCD_COMMENT_REPORT""><Line>a</Line><Line>b</Line><Line /><Line>c</Line></Comment></Command>")
             Dim p As New PCDMIS
@@ -153,7 +153,7 @@ Public Class EngineTests
     End Sub
 
     <Fact>
-    Public Sub Job06_DimensionsOfLocationLegacyAndGeometricToleranceCommands()
+    Public Sub DimensionsOfLocationLegacyAndGeometricToleranceCommands()
         Using h As New TestHost(Feature &
             "<Command Type=""DIMENSION_START_LOCATION"" ID=""LOC1"" IsDimension=""true""><Field Type=""REF_ID"" Index=""1"" Value=""CIR1"" /><Field Type=""UNIT_TYPE"" Toggle=""2"" /><Field Type=""OUTPUT_TYPE"" Toggle=""3"" /></Command>" &
             "<Command Type=""1002"" ID=""LOC1"" IsDimension=""true"" IsLocationAxis=""true""><Field Type=""AXIS"" Value=""X"" /><Field Type=""NOMINAL"" Value=""10"" /><Field Type=""DIM_MEASURED"" Value=""10.02"" /><Field Type=""F_MINUS_TOL"" Value=""0.05"" /></Command>" &
@@ -187,7 +187,7 @@ Public Class EngineTests
     End Sub
 
     <Fact>
-    Public Sub Job06_FeatureControlFrameGivesItsFeatureAndSummaryRows()
+    Public Sub FeatureControlFrameGivesItsFeatureAndSummaryRows()
         Using h As New TestHost(Feature & "<Command Type=""FEATURE_CONTROL_FRAME"" ID=""FCF1""><Field Type=""GDT_SYMBOL"" Toggle=""2"" /><Field Type=""GDT_SYMBOL"" Index=""1"" Toggle=""2"" />" &
             "<Field Type=""UNIT_TYPE"" Index=""1"" Toggle=""2"" /><Field Type=""DIM_RPT_DATUM"" Index=""1"" Value=""A"" /><Field Type=""LINE2_FEATNAME"" Index=""1"" Value=""CIR1:POS"" />" &
             "<Field Type=""LINE2_DEV"" Index=""1"" Value=""0.026"" /><Field Type=""LINE2_PLUSTOL"" Index=""1"" Value=""0.1"" /><Field Type=""SUMMARY_AXIS"" Index=""1"" Value=""TP"" />" &
@@ -201,7 +201,7 @@ Public Class EngineTests
     End Sub
 
     <Fact>
-    Public Sub Job06_ThicknessGageDistanceTakesThePlaneAndItsLowerToleranceNegative()
+    Public Sub ThicknessGageDistanceTakesThePlaneAndItsLowerToleranceNegative()
         Using h As New TestHost("<Command Type=""THICKNESS_GAGE"" ID=""TG1"" /><Command Type=""CONSTRUCT_PLANE"" ID=""PLN1""><Field Type=""UNIT_TYPE"" Toggle=""2"" /></Command>" & Distance)
             Dim p As New PCDMIS
             Dim read = Function(id As String) p.DimensionCommand(h.Folder, h.Cmd(id), -1, "DIMENSIONS180464")
@@ -214,7 +214,7 @@ Public Class EngineTests
     End Sub
 
     <Fact>
-    Public Sub Job07_ChangesTolerancesInTheProgram()
+    Public Sub ChangesTolerancesInTheProgram()
         Using h As New TestHost(Feature & Distance & "<Command Type=""ASME_SIZE_COMMAND"" ID=""SZ1"" IsDimension=""true""><Field Type=""MODIFIER_LIST"" Index=""1"" Value=""LP"" /></Command>" &
             "<Command Type=""FEATURE_CONTROL_FRAME"" ID=""FCF1""><Field Type=""GDT_SYMBOL"" Index=""1"" Toggle=""2"" /><Field Type=""LINE2_FEATNAME"" Index=""1"" Value=""CIR1:M"" />" &
             "<Field Type=""LINE2_FEATNAME"" Index=""2"" Value=""CIR1:D"" /><Field Type=""SIZE_SYMBOL"" Index=""2"" Toggle=""1"" /></Command>")
@@ -234,13 +234,13 @@ Public Class EngineTests
     End Sub
 
     <Fact>
-    Public Sub Job08_NamesOfGdtSymbolNumbers()
+    Public Sub NamesOfGdtSymbolNumbers()
         Dim p As New PCDMIS
         Assert.Equal({"TRUE_DIAM_LOCATION", "FLATNESS", "KEYIN", "UNKNOWN DIMENSION TYPE"}, {2, 10, 19, 20}.Select(Function(n) p.FctSelectFCFType(n, "")))
     End Sub
 
     <Fact>
-    Public Sub Job09_TimerReadsProbeCalibrationDatesFromResultsFiles()
+    Public Sub TimerReadsProbeCalibrationDatesFromResultsFiles()
         Using h As New TestHost(""), r As New TestRegistry(h.Folder & "probes")
             Dim dir As String = Directory.CreateDirectory(h.Folder & "probes").FullName
             For Each n As String In {"PRB0", "PRB1", "PRB2"} : File.WriteAllText(Path.Combine(dir, n & ".PRB"), "") : Next
@@ -267,7 +267,7 @@ Public Class EngineTests
     End Sub
 
     <Fact>
-    Public Sub Job10_And14_RegisteredVersionsAndHostSettingsFromTheRegistry()
+    Public Sub RegisteredVersionsAndHostSettingsFromTheRegistry()
         Using r As New TestRegistry
             Dim p As New PCDMIS
             Assert.Equal({"2019 R1"}, p.GetListOfInstalledPCDMISVersions(""))
@@ -284,7 +284,7 @@ Public Class EngineTests
     End Sub
 
     <Fact>
-    Public Sub Job11_ToolMayNotStartTwice()
+    Public Sub ToolMayNotStartTwice()
         Using h As New TestHost("")
             Dim p As New PCDMIS
             Assert.True(p.ApplicationCanBeStart("PCDLRN"))  ' its own process counts once
@@ -295,7 +295,7 @@ Public Class EngineTests
     End Sub
 
     <Fact>
-    Public Sub Job12_MissingVariablesAreInsertedAfterTheExistingOnes()
+    Public Sub MissingVariablesAreInsertedAfterTheExistingOnes()
         Using h As New TestHost("<Command Type=""MOVE"" ID=""START"" /><Command Type=""ASSIGNMENT"" ID=""A1"" IsFlowControl=""true""><Field Type=""DEST_EXPR"" Value=""V1"" /></Command><Command Type=""MOVE"" ID=""END"" />")
             Dim p As New PCDMIS
             Assert.False(p.VariablesAreExistingInsideOfPartProgram(h.Folder, New List(Of String) From {"V1", "V2"}, False))
@@ -310,7 +310,7 @@ Public Class EngineTests
     End Sub
 
     <Fact>
-    Public Sub Job13_ReleasesTheHostAndQuitsIt()
+    Public Sub ReleasesTheHostAndQuitsIt()
         Using h As New TestHost("")
             Dim p As New PCDMIS
             p.ListOfProbes(h.Folder)
