@@ -138,7 +138,7 @@ Partial Public Class PCDMIS
                         End If
                 End Select
             Else
-                Dim fitpara As FitParameter_ = New FitParameter_()
+                Dim fitpara As FitParameter_
                 ' A fit code overrides the command's own tolerance fields. The signed table
                 ' deviations are stored unchanged.
                 fitpara = GetFitParameter(ToleranceCode, returnWert.Nominal)
